@@ -1,0 +1,410 @@
+Option Explicit On
+Imports System.Runtime.InteropServices
+Imports Newtonsoft.Json
+Module DataManage
+    Public cn2 As SqlClient.SqlConnection
+    Public cn3 As SqlClient.SqlConnection
+    Public sqlConnStr As String
+    Public MainForm As frmKQ = frmKQ
+    Public DataThread As Form
+    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias _
+        "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
+        ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, _
+        ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias _
+        "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
+        ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Public Function RWStr2INI(ByVal lpAppName As String, ByVal lpKeyName As String, Optional ByVal NewValOrDefVal As String = "", _
+                              Optional ByVal bWrite As Boolean = False, Optional ByVal lpFileName As String = "") As String
+        If lpFileName = "" Then lpFileName = Application.StartupPath & "\Config.ini"
+        Dim x As String = New String(Chr(0), 500)
+        Try
+            If GetPrivateProfileString(lpAppName, lpKeyName, "", x, x.Length, lpFileName.Clone) > 0 Then
+                ' The buffer holds 500 characters; text after the first NUL is dropped.
+                x = Left$(x, InStr(x, Chr(0)) - 1)
+            Else
+                x = ""
+            End If
+            ' This writes when asked and the value differs. It also writes when the key is empty
+            ' and a default is given, so reading with a default seeds the file.
+            If (bWrite And x <> NewValOrDefVal) Or (x.Length = 0 And NewValOrDefVal.Length > 0) Then
+                Dim ret As Integer = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName.Clone)
+                ret.ToString()
+                Return NewValOrDefVal
+            End If
+            Return x
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+    ' 路径处理
+    Function GetPath() As String
+        Return Application.StartupPath             ' 返回当前应用程序目录
+    End Function
+
+    ' 写日志
+    Sub WriteLog(strStyle As String, strContent As String)
+        ' The flag is shared by every caller. A second caller spins until the first finishes.
+        Static IsMe As Boolean
+        Do While IsMe
+        Loop
+        IsMe = True
+        Try
+            Dim strTime As String = Now().ToString("yyyy-MM-dd HH:mm:ss")
+            Dim logPath As String = GetPath() & "\log"
+            If My.Computer.FileSystem.DirectoryExists(logPath) = False Then
+                My.Computer.FileSystem.CreateDirectory(logPath)
+            End If
+            ' There is one file per day, named yyyyMMdd.txt under the log folder.
+            logPath = logPath & "\" & CDate(strTime).ToString("yyyyMMdd") & ".txt"
+            If My.Computer.FileSystem.FileExists(logPath) = False Then
+                My.Computer.FileSystem.WriteAllText(logPath, String.Empty, False)
+            End If
+            Dim str As String = String.Empty
+            str = "******************" & strTime & "**********************" & vbCrLf
+            str = str & "*************操作类型[" & strStyle & "]***************" & vbCrLf
+            str = str & "***************错误原因***************" & vbCrLf
+            str = str & strContent & vbCrLf & vbCrLf & vbCrLf
+            My.Computer.FileSystem.WriteAllText(logPath, str, True)
+            MessageShow(strContent)
+        Catch ex As Exception
+
+        End Try
+        IsMe = False
+    End Sub
+    Public Function ExecuteSql(sqlFileName As String, Optional TableName As String = Nothing) As Boolean
+        Dim TReadFile As String = Application.StartupPath & "\" & sqlFileName & ".sql"
+        If Not IO.File.Exists(TReadFile) Then Return False
+        Dim bShowErr As Boolean = True
+        Dim bIsOK As Boolean = False
+        Dim tf As IO.StreamReader = IO.File.OpenText(TReadFile)
+        TReadFile = tf.ReadToEnd()
+        tf.Close()
+        If IsNothing(TableName) Then TableName = sqlFileName
+        If Not sqlFileName = TableName Then
+            ' The script names its table as sqlFileName & "X". That placeholder is renamed to
+            ' TableName.
+            TReadFile = Replace(TReadFile, sqlFileName & "X", TableName)
+        End If
+        ' Batches are split on "GO" plus CRLF, in any case. Chunks of five characters or fewer are
+        ' skipped.
+        Dim qls() As String = Split(TReadFile, "GO" & vbCrLf, , vbTextCompare)
+        Dim cn As New SqlClient.SqlConnection
+        If Not OpenMsSqlConn(cn) Then Return False
+        For i = 0 To qls.Length - 1
+            If qls(i).Length > 5 Then
+                Try
+                    Dim cmd As New SqlClient.SqlCommand(qls(i), cn)
+                    cmd.ExecuteNonQuery()
+                    bIsOK = True
+                Catch ex As Exception
+                    ' Only the first failure is shown. The result is True if any batch succeeded.
+                    If bShowErr Then MessageBox.Show(ex.Message & vbCrLf & "----->>" & vbCrLf & qls(i))
+                    bShowErr = False
+                End Try
+            End If
+        Next
+        CloseSqlConn(cn)
+        Return bIsOK
+    End Function
+
+    Public Sub SaveLocation(e As Object)
+        ' cn2 stays open after the insert; it is closed when the data thread ends.
+        If Not OpenMsSqlConn(cn2) Then Exit Sub
+        Try
+            Dim gff As String = "INSERT INTO FR_M_Locat(MID,DT,Location) VALUES (@MID,GETDATE(),@Location)"
+            Dim cmd As New SqlClient.SqlCommand(gff, cn2)
+            cmd.Parameters.AddWithValue("@MID", e(0).ToString)
+            ' e(0) is the MID and e(1) is the location. Appending "" turns a Nothing location into
+            ' an empty string.
+            cmd.Parameters.AddWithValue("@Location", e(1) & "")
+            cmd.ExecuteNonQuery()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+    Public Enum AllMcuDaType
+        LVMcuGN = 0            '// 分组
+        LVMcuId = 1            '// 编号
+        LVMcuIp = 2            '// IP地址
+        LVMcuPort = 3          '// 端口
+        LVMcuAddr = 4          '// 通讯地址
+        LVMcuDate = 5          '// 投运日期
+        LVMcuSN = 6            '// 出厂编号
+        LVMcuPlace = 7         '// 安装地点
+        LVMcuTableNa = 8       '// 数据表名
+        LVMcuGID = 9           '// GatherID 通讯地址
+        LVMcuLocat = 10        '// 最近一次的地理位置,电池电量,信号值等
+    End Enum
+    Public Delegate Sub Invoke_McuDa(LVitm As ListViewItem)
+    ''' <summary>
+    ''' The array is indexed directly by device ID, 0 to 32767.
+    ''' </summary>
+    Public AllMcuDa(32767) As ListViewItem
+    Private Function getNoteTableName(McuId As UInt16, x As DateTime) As String
+        Static NoteTable As String
+        Try
+            ' This is cached for the life of the process, including an empty result, so INI
+            ' changes need a restart.
+            If NoteTable Is Nothing Then NoteTable = RWStr2INI("Server", "NoteTable")
+            Dim name As String
+            ' An INI value longer than one character overrides the device's own table name in
+            ' column 8.
+            If NoteTable.Length > 1 Then
+                name = NoteTable
+            Else
+                name = AllMcuDa(McuId).SubItems(8).Text
+            End If
+            ' Appending "&" guarantees ty(1) exists. "Note" gives "Note", and "Note&yyyyMM" gives
+            ' "Note" plus the year and month of x.
+            Dim ty As String() = Split(name & "&", "&")
+            '-- 0:标识 1:%Y%m 或其他后缀 注意时间格式要与磁盘一致
+            If ty(1).Length = 0 Then
+                ty(1) = ty(0)
+            Else
+                ty(1) = ty(0) & x.ToString(ty(1))
+            End If
+            Return ty(1)
+        Catch ex As Exception
+
+        End Try
+        Return ""
+    End Function
+
+    Private Function IntoExTable(McuID As UInt16, Card As String, t As DateTime, ByRef EnEx As Byte) As String
+        Static AllIdx(2) As Byte
+        Static di As String() '数组是 One To Many，多下标对应到一个数据
+        If EnEx = 0 Then
+            SetExTable(AllIdx, di)
+            ' Per the enum comment, 1 means in and 2 means out. The result is 2 when nothing
+            ' precedes the first marker.
+            EnEx = CByte(IIf(di(0) = "", 2, 1))                '//0:未定义 1:进 2:出
+        End If
+        ' di and AllIdx are static, so each call overwrites the same slots. Slot index 0 is
+        ' treated as not configured.
+        If AllIdx(0) > 0 Then di(AllIdx(0)) = " '" & McuID.ToString & "' "
+        If AllIdx(1) > 0 Then di(AllIdx(1)) = " '" & Card.ToString & "' "
+        If AllIdx(2) > 0 Then di(AllIdx(2)) = " '" & t.ToString("yyyy-MM-dd HH:mm:ss") & "' "
+        Dim c00 As String = ""
+        For i As Byte = 0 To di.Length - 1
+            c00 &= di(i)
+        Next
+        Return c00
+    End Function
+    Private Sub SetExTable(ByRef DaIdx() As Byte, ByRef ListIdx() As String)
+        Dim ty As String = RWStr2INI("Extensions", "LineTable2")
+        ' Example: "select $mcid as m" becomes "select $ $mcid as m" and splits into "select", "",
+        ' "mcid as m". The token keeps only " as m" and slot 1 is recorded to receive the value.
+        ty = LCase(Replace(ty, ",$", ", $"))
+        ty = Replace(ty, " $", " $ $")
+        ' Each " $" marker leaves an empty slot just before its token. A recognised token's value
+        ' is written into that slot later.
+        Dim ty2() As String = Split(ty, " $")
+        For i As Byte = 1 To ty2.Length - 1
+            ty = Split(ty2(i), " as ", 2)(0)
+            Select Case ty
+                Case "mcid"
+                    ty2(i) = " as " & Split(ty2(i), " as ", 2)(1)
+                    DaIdx(0) = CByte(i - 1)
+                Case "cardno"
+                    ty2(i) = " as " & Split(ty2(i), " as ", 2)(1)
+                    DaIdx(1) = CByte(i - 1)
+                Case "datetime"
+                    ty2(i) = " as " & Split(ty2(i), " as ", 2)(1)
+                    DaIdx(2) = CByte(i - 1)
+            End Select
+        Next
+        ListIdx = ty2
+    End Sub
+    Public KQNoteList As New Collection
+    Public cmdNew(32767) As Byte
+    Public Sub addNewNote()
+        Do While KQNoteList.Count > 0
+            ' Each packet gets one retry. Two failures in a row stop the loop and leave the rest
+            ' queued.
+            If Not ExpOneNotePacket() Then
+                If Not ExpOneNotePacket() Then
+                    Return
+                End If
+            End If
+        Loop
+
+    End Sub
+    Public Delegate Sub dl_ShowNewNote(McuId As UInt16, CardNo As UInt32, dt As DateTime, tg As Integer)
+    Public Delegate Function dl_ReIntInvoke() As Integer
+    Public Delegate Sub dl_Invoke()
+    Public Delegate Sub dl_ReInvoke(msg As Object)
+    Public Structure IpAndPort
+        Public Ip As String
+        Public Port As Integer
+    End Structure
+    Function getMcuIpPort(McuId As UInt16) As IpAndPort
+        Dim ty As New IpAndPort
+        Try
+            ty.Ip = AllMcuDa(McuId).SubItems(2).Text
+            ty.Port = AllMcuDa(McuId).SubItems(3).Text
+        Catch ex As Exception
+            ty.Ip = ""
+            ty.Port = 0
+        End Try
+        Return ty
+    End Function
+    Public Structure usAddrPacket
+        Public Ip As String
+        Public Port As Integer
+        Public t As DateTime
+        Public Mid As Int16
+    End Structure
+    Public tempMcuId As Short
+    Public toPort As Integer
+    Public Property McuNoteAddr(McuId As UInt16, Optional McuSN As String = "") As Integer
+        Set(value As Integer)
+            Try
+                If Not IsNothing(AllMcuDa(McuId)) Then
+                    ' A serial of one character or less skips the serial check.
+                    If McuSN.Length > 1 Then
+                        If AllMcuDa(McuId).SubItems(6).Text = McuSN Then
+                            AllMcuDa(McuId).SubItems(4).Text = value
+                        End If
+                    Else
+                        AllMcuDa(McuId).SubItems(4).Text = value
+                    End If
+                End If
+            Catch ex As Exception
+            End Try
+        End Set
+        Get
+            Try
+                ' -2 means tempMcuId. -3 means unknown, missing, negative port, non-numeric text
+                ' or serial mismatch.
+                If McuId = tempMcuId Then Return -2
+                If Not IsNothing(AllMcuDa(McuId)) Then
+                    If AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuPort).Text < 0 Then Return -3
+                    If McuSN.Length > 1 Then
+                        ' The serial matches either McuSN or the ID padded to six digits, e.g. 42
+                        ' gives "000042".
+                        If AllMcuDa(McuId).SubItems(6).Text = McuSN Or
+                            AllMcuDa(McuId).SubItems(6).Text = McuId.ToString.PadLeft(6, "0") Then
+                            Return AllMcuDa(McuId).SubItems(4).Text
+                        End If
+                    Else
+                        Return AllMcuDa(McuId).SubItems(4).Text
+                    End If
+                End If
+            Catch ex As Exception
+            End Try
+            Return -3
+        End Get
+    End Property
+    Public OnLineLists As New Collection
+    Private OnLineLists_Lock As New Object
+    Private WeiXinDa_Lock As New Object
+    Public Sub UpMcuLastTime(McuId As UInt16, bAdd As Boolean)
+        SyncLock OnLineLists_Lock
+            Try
+                ' 只有已有的ID才能移走
+                OnLineLists.Remove(McuId.ToString)
+            Catch ex As Exception
+            End Try
+            If Not bAdd Then
+                Exit Sub
+            End If
+            Try
+                ' Removing first and adding after the last entry moves a refreshed device to the
+                ' end, so the oldest refresh sits first.
+                OnLineLists.Add({McuId, Now}, McuId.ToString, , OnLineLists.Count)
+            Catch ex As Exception
+                WriteLog("刷新机器在线时间(" & McuId.ToString & ")", ex.Message)
+            End Try
+        End SyncLock
+    End Sub
+    Public Function OpenMsSqlConn(ByRef cn As SqlClient.SqlConnection) As Boolean
+        Try
+            ' The connection string is read once. If it is missing, a local SSPI default is saved
+            ' back to the INI.
+            If sqlConnStr Is Nothing Then
+                sqlConnStr = RWStr2INI("Server", "DatabaseConnection")
+                If sqlConnStr.Length < 2 Then
+                    sqlConnStr = "Data Source=(Local);Initial Catalog=MCU;Persist Security Info=True;Integrated Security=SSPI;"
+                    RWStr2INI("Server", "DatabaseConnection", sqlConnStr, True)
+                End If
+            End If
+            If IsNothing(cn) Then
+                cn = New SqlClient.SqlConnection(sqlConnStr)
+                cn.Open()
+            Else
+                ' Only a closed connection is reopened; open ones are reused as they are.
+                If cn.State = ConnectionState.Closed Then
+                    cn.ConnectionString = sqlConnStr
+                    cn.Open()
+                End If
+            End If
+            Return True
+        Catch ex As Exception
+            WriteLog("打开SQL数据库连接", ex.Message)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' cn is late bound and passed ByRef, so the caller's variable becomes Nothing. With bDel False
+    ''' the object is kept for reuse.
+    ''' </summary>
+    Public Sub CloseSqlConn(ByRef cn As Object, Optional bDel As Boolean = True)
+        Try
+            If ConnectionState.Closed <> cn.State Then
+                cn.Close()
+            End If
+            If bDel Then
+                cn.Dispose()
+                cn = Nothing
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+    Public Sub DataSaveTh()
+        Try
+            Threading.Thread.CurrentThread.Name = "记录数处理"
+            Threading.Thread.CurrentThread.IsBackground = True
+            ' A hidden form gives this thread a message loop. Application.Run blocks until
+            ' Close_DataTh closes it, then the shared connections are closed.
+            DataThread = New Form
+            DataThread.Name = "DataThread"
+            DataThread.Opacity = 0
+            DataThread.ShowInTaskbar = False
+            DataThread.WindowState = FormWindowState.Minimized
+            Application.Run(DataThread)
+            CloseSqlConn(cn2)
+            CloseSqlConn(cn3)
+        Catch ex As Exception
+            WriteLog("记录数处理", ex.Message)
+        End Try
+        DataThread = Nothing
+    End Sub
+    Public Sub Close_DataTh()
+        DataThread.Close()
+    End Sub
+    Public SetupData As SetupMcu
+    Public Sub AutoUpdateData()
+        Try
+            Threading.Thread.CurrentThread.Name = "检测数据库更新"
+            Threading.Thread.CurrentThread.IsBackground = True
+            ' This hidden form also runs its own message loop until closed.
+            SetupData = New SetupMcu
+            SetupData.AxKQJ1.ConnectMode = 1
+            SetupData.AxKQJ1.SendUserCode("#00-00-1")
+            SetupData.AxKQJ2.ConnectMode = 1
+            SetupData.AxKQJ2.SendUserCode("#00-00-1")
+            SetupData.AxKQJ2.SendUserCode("#00-02-1")
+            SetupData.Opacity = 0
+            SetupData.ShowInTaskbar = False
+            SetupData.WindowState = FormWindowState.Minimized
+            Application.Run(SetupData)
+        Catch ex As Exception
+            WriteLog("检测数据库更新线程", ex.Message)
+        End Try
+        SetupData = Nothing
+    End Sub
+
+End Module
