@@ -15,7 +15,7 @@ namespace AlveRel
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [ComSourceInterfaces("AlveRel.__SELNERA\0\0")]
     [ComImport()]
-    public class SELNERAClass : _SELNERA, SELNERA, __SELNERA_Event
+    public partial class SELNERAClass : _SELNERA, SELNERA, __SELNERA_Event
     {
         
         /// <summary>
@@ -239,6 +239,8 @@ namespace AlveRel
         Inc_Busy = 4,
         
         Inc_Version = 99,
+
+        McAnswer = 0x80,
     }
     
     /// <summary>

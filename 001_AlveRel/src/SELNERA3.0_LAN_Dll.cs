@@ -292,6 +292,68 @@ namespace AlveRel {
         [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.BStr)]
         string getMemoryData([System.Runtime.InteropServices.InAttribute()] short MCID, [System.Runtime.InteropServices.InAttribute()] int nAddr, [System.Runtime.InteropServices.InAttribute()] short nCount, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OptionalAttribute()] short DisMode);
+        
+        // Members added after the type library's last slot, so no existing slot moves.
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300d6)]
+        int InputDelay { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300d7)]
+        bool CancelWork { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300d8)]
+        string ServerHost { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300d9)]
+        int ServerPort { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300da)]
+        int ErrNumber { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x400300db)]
+        int SendDaId { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300e2)]
+        bool Help { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300e0)]
+        short CardLength { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300df)]
+        bool PassOK { get; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300de)]
+        AlveRel.LanguageType Language { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300dd)]
+        AlveRel.ConnectType ConnectMode { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300dc)]
+        string ConnectPwd { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300db)]
+        string RemoteHost { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300da)]
+        int RemotePort { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300d9)]
+        bool PortOpen { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300d8)]
+        short CommPort { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300d7)]
+        string CommSettings { get; set; }
+        
+        [System.Runtime.InteropServices.DispIdAttribute(0x680300d6)]
+        bool OnlineKQ { get; set; }
+        
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [return: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.BStr)]
+        string get_GetErrMessage([System.Runtime.InteropServices.InAttribute()] int Err_Number);
+        
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        void InputByte([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OutAttribute()] ref System.Array bytes);
     }
     
     /// <summary>

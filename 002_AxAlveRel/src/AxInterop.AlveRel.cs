@@ -52,7 +52,7 @@ namespace AxAlveRel {
     }
     
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
-    public class AxSPKQJ3EventMulticaster : AlveRel.__SPKQJ3 {
+    public class AxSPKQJ3EventMulticaster : AlveRel.__SELNERA {
         
         private AxSPKQJ3 parent;
         

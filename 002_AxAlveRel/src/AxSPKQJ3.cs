@@ -18,7 +18,7 @@ namespace AxAlveRel
     [AxHost.ClsidAttribute("{7d751462-95a6-44a8-afa3-a75fd90280e0}"), DefaultEvent("InputEventRe"), DesignTimeVisible(true)]
     public class AxSPKQJ3 : AxHost
     {
-        private _SPKQJ3 ocx;
+        private _SELNERA ocx;
         private AxSPKQJ3EventMulticaster eventMulticaster;
         private ConnectionPointCookie cookie;
         private __SPKQJ3_InputEventReEventHandler InputEventReEvent;
@@ -477,7 +477,7 @@ namespace AxAlveRel
             // Here newVal is false and bRead is true, so the value read back lands in the
             // discarded array. Callers that need the backlight state must use the three-argument
             // overload.
-            return (bool) typeof(_SPKQJ3).GetMethod("BackLight").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("BackLight").Invoke(this.ocx, parameters);
         }
 
         public virtual bool BackLight(short mCID, ref bool newVal, bool bRead)
@@ -509,7 +509,7 @@ namespace AxAlveRel
             // The empty reCardId and the false aUTH_LB are fixed defaults. Whatever card id the
             // control returns by reference is dropped, so use the full overload to get it.
             object[] parameters = new object[] { mCID, sectorAdr, hexPwd, "", false };
-            return (bool) typeof(_SPKQJ3).GetMethod("CardPwdAuthentication").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("CardPwdAuthentication").Invoke(this.ocx, parameters);
         }
 
         public virtual bool CardPwdAuthentication(short mCID, byte sectorAdr, string hexPwd, ref string reCardId, bool aUTH_LB)
@@ -566,7 +566,7 @@ namespace AxAlveRel
             // Passes zero as newVal and true as bRead. The contrast value read back is discarded;
             // only success is returned.
             object[] parameters = new object[] { mCID, (short) 0, true };
-            return (bool) typeof(_SPKQJ3).GetMethod("ContrastSet").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("ContrastSet").Invoke(this.ocx, parameters);
         }
 
         public virtual bool ContrastSet(short mCID, ref short newVal, bool bRead)
@@ -585,11 +585,11 @@ namespace AxAlveRel
                 // The multicaster is created before the cookie because the connection point needs
                 // a live sink object to advise.
                 this.eventMulticaster = new AxSPKQJ3EventMulticaster(this);
-                // Advising on the __SPKQJ3 source interface is what makes the control's events
+                // Advising on the __SELNERA source interface is what makes the control's events
                 // reach RaiseOn* below. If this throws, the exception is swallowed, the control
                 // still works for calls, and no InputEventRe, ProgressEvent or SendACKEvent
                 // handler is ever invoked.
-                this.cookie = new ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(__SPKQJ3));
+                this.cookie = new ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(__SELNERA));
             }
             catch (Exception)
             {
@@ -602,9 +602,9 @@ namespace AxAlveRel
             {
                 throw new AxHost.InvalidActiveXStateException("InceptAnnal", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // Calls the control directly, not through reflection, with the EXREMEIN mode and an
+            // Calls the control directly, not through reflection, with the Inc_Note mode and an
             // amount of 1.
-            return this.ocx.InceptAnnal(InceptType.EXREMEIN, 1);
+            return this.ocx.InceptAnnal(InceptType.Inc_Note, 1);
         }
 
         public virtual object InceptAnnal(InceptType incMode, int amount)
@@ -625,7 +625,7 @@ namespace AxAlveRel
             // Passes a count of zero, an empty lastNote and bSynchro true. Any lastNote written
             // back by the control is dropped.
             object[] parameters = new object[] { mCID, 0, "", true };
-            return (bool) typeof(_SPKQJ3).GetMethod("InceptCmd").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("InceptCmd").Invoke(this.ocx, parameters);
         }
 
         public virtual bool InceptCmd(short mCID, int iCount, ref string lastNote, bool bSynchro)
@@ -646,7 +646,7 @@ namespace AxAlveRel
             // Fills in a fixed port value and an empty host name. Callers that need another port
             // must use the four-argument overload.
             object[] parameters = new object[] { mCID, sIp, (short) 0x2254, "" };
-            return (bool) typeof(_SPKQJ3).GetMethod("HostSetup").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("HostSetup").Invoke(this.ocx, parameters);
         }
 
         public virtual bool HostSetup(short mCID, string sIp, short sPort, string hostName)
@@ -760,7 +760,7 @@ namespace AxAlveRel
             // Enrols with an empty name and door groups A and B and info group all zero. To assign
             // groups, call the six-argument overload.
             object[] parameters = new object[] { mCID, cardID, "", (short) 0, (short) 0, (short) 0 };
-            return (bool) typeof(_SPKQJ3).GetMethod("EnrolCard").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("EnrolCard").Invoke(this.ocx, parameters);
         }
 
         public virtual bool EnrolCard(short mCID, string cardID, string tName, short doorGroupA, short doorGroupB, short infoGroup)
@@ -790,7 +790,7 @@ namespace AxAlveRel
             // tName is passed empty and any name the control returns for the card is dropped; the
             // result only says whether the read succeeded.
             object[] parameters = new object[] { mCID, cardID, "" };
-            return (bool) typeof(_SPKQJ3).GetMethod("EnrolCardRead").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("EnrolCardRead").Invoke(this.ocx, parameters);
         }
 
         public virtual bool EnrolCardRead(short mCID, string cardID, ref string tName)
@@ -820,7 +820,7 @@ namespace AxAlveRel
             // Passes zero and bRead true. The mode read back is discarded, so this overload
             // reports success only.
             object[] parameters = new object[] { mCID, (short) 0, true };
-            return (bool) typeof(_SPKQJ3).GetMethod("EnrolModeSel").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("EnrolModeSel").Invoke(this.ocx, parameters);
         }
 
         public virtual bool EnrolModeSel(short mCID, ref short newVal, bool bRead)
@@ -928,7 +928,7 @@ namespace AxAlveRel
             // Passes an error number of zero rather than the current ErrNumber property; read
             // ErrNumber and pass it explicitly to get that message.
             object[] parameters = new object[] { 0 };
-            return (string) typeof(_SPKQJ3).GetMethod("get_GetErrMessage").Invoke(this.ocx, parameters);
+            return (string) typeof(_SELNERA).GetMethod("get_GetErrMessage").Invoke(this.ocx, parameters);
         }
 
         public virtual string get_GetErrMessage(int err_Number)
@@ -957,7 +957,7 @@ namespace AxAlveRel
             }
             // disMode defaults to zero here.
             object[] parameters = new object[] { mCID, nAddr, nCount, (short) 0 };
-            return (string) typeof(_SPKQJ3).GetMethod("getMemoryData").Invoke(this.ocx, parameters);
+            return (string) typeof(_SELNERA).GetMethod("getMemoryData").Invoke(this.ocx, parameters);
         }
 
         public virtual string getMemoryData(short mCID, int nAddr, short nCount, short disMode)
@@ -975,9 +975,9 @@ namespace AxAlveRel
             {
                 throw new AxHost.InvalidActiveXStateException("InitMachine", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            // Defaults to MCUInitType.pureMode. Other initialisation types need the two-argument
+            // Defaults to MCUInitType.mInitValA. Other initialisation types need the two-argument
             // overload.
-            return this.ocx.InitMachine(mCID, MCUInitType.pureMode);
+            return this.ocx.InitMachine(mCID, MCUInitType.mInitValA);
         }
 
         public virtual bool InitMachine(short mCID, MCUInitType initVal)
@@ -993,10 +993,10 @@ namespace AxAlveRel
         {
             try
             {
-                // If the control does not expose _SPKQJ3, the cast throws and the exception is
+                // If the control does not expose _SELNERA, the cast throws and the exception is
                 // swallowed. ocx then stays null, and every property and method below throws
                 // InvalidActiveXStateException instead of reaching the control.
-                this.ocx = (AlveRel._SPKQJ3) this.GetOcx();
+                this.ocx = (AlveRel._SELNERA) this.GetOcx();
             }
             catch (Exception)
             {
@@ -1048,7 +1048,7 @@ namespace AxAlveRel
             }
             // The admin code is passed as an empty string.
             object[] parameters = new object[] { mCID, "" };
-            return (string) typeof(_SPKQJ3).GetMethod("MCU_SN").Invoke(this.ocx, parameters);
+            return (string) typeof(_SELNERA).GetMethod("MCU_SN").Invoke(this.ocx, parameters);
         }
 
         public virtual string MCU_SN(short mCID, string adminCode)
@@ -1096,7 +1096,7 @@ namespace AxAlveRel
             }
             // Passes zero and bRead true. The output mode read back is discarded.
             object[] parameters = new object[] { mCID, (short) 0, true };
-            return (bool) typeof(_SPKQJ3).GetMethod("OutMode_TTS").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("OutMode_TTS").Invoke(this.ocx, parameters);
         }
 
         public virtual bool OutMode_TTS(short mCID, ref short newVal, bool bRead)
@@ -1153,7 +1153,7 @@ namespace AxAlveRel
             // sound defaults to false, so text is sent without sound unless the four-argument
             // overload is used.
             object[] parameters = new object[] { mCID, sTxt, row, false };
-            return (bool) typeof(_SPKQJ3).GetMethod("TextSend").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("TextSend").Invoke(this.ocx, parameters);
         }
 
         public virtual bool TextSend(short mCID, string sTxt, short row, bool sound)
@@ -1173,7 +1173,7 @@ namespace AxAlveRel
             }
             // Passes zero and bRead true. The adjustment read back is discarded.
             object[] parameters = new object[] { mCID, (short) 0, true };
-            return (bool) typeof(_SPKQJ3).GetMethod("TimeAdjust").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("TimeAdjust").Invoke(this.ocx, parameters);
         }
 
         public virtual bool TimeAdjust(short mCID, ref short newVal, bool bRead)
@@ -1202,7 +1202,7 @@ namespace AxAlveRel
             }
             // Passes zero and bRead true. The volume read back is discarded.
             object[] parameters = new object[] { mCID, (short) 0, true };
-            return (bool) typeof(_SPKQJ3).GetMethod("VolumeAdjust").Invoke(this.ocx, parameters);
+            return (bool) typeof(_SELNERA).GetMethod("VolumeAdjust").Invoke(this.ocx, parameters);
         }
 
         public virtual bool VolumeAdjust(short mCID, ref short newVal, bool bRead)

@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds everything (the win32 stand-ins with gcc, then FR.sln); `bash build.sh test` also runs
+# all tests, under Xvfb when no DISPLAY is set.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+mkdir -p stubs/win32/bin
+gcc -shared -fPIC -O2 -o stubs/win32/bin/libkernel32.so stubs/win32/kernel32.c
+gcc -shared -fPIC -O2 -o stubs/win32/bin/libuser32.so stubs/win32/user32.c
+dotnet build FR.sln
+if [ "${1:-}" = test ]; then
+    if [ -z "${DISPLAY:-}" ]; then
+        xvfb-run -a dotnet test FR.sln --no-build
+    else
+        dotnet test FR.sln --no-build
+    fi
+fi
