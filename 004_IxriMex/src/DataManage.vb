@@ -66,7 +66,7 @@ Module DataManage
             str = str & "***************错误原因***************" & vbCrLf
             str = str & strContent & vbCrLf & vbCrLf & vbCrLf
             My.Computer.FileSystem.WriteAllText(logPath, str, True)
-            MessageShow(strContent)
+            MainForm.MessageShow(strContent)
         Catch ex As Exception
 
         End Try
@@ -229,6 +229,123 @@ Module DataManage
             End If
         Loop
 
+    End Sub
+    ''' <summary>
+    ''' Stores the oldest record packet of KQNoteList (a terminal's F2 frame, laid out at the top
+    ''' of Socket1Thread.UdpS1_Event) in the record table, shows each new record, keeps the record
+    ''' pointer and acknowledges to the terminal. False keeps the packet for a retry.
+    ''' </summary>
+    Private Function ExpOneNotePacket() As Boolean
+        Static NoteExEn As Byte
+        Dim pk As Object
+        SyncLock KQNoteList
+            If KQNoteList.Count = 0 Then Return True
+            pk = KQNoteList(1)
+        End SyncLock
+        Dim bg() As Byte = pk(0)
+        Dim McuId As UInt16 = bg(3) * 256 + bg(2)
+        Try
+            If Not OpenMsSqlConn(cn2) Then Return False
+            Dim firstAddr As Integer = bg(4) + bg(5) * 256 + bg(6) * 65536
+            Dim lastAddr As Integer = McuNoteAddr(McuId)
+            For i As Integer = 0 To bg(1) - 1
+                ' Records up to the stored pointer were stored before: a resent packet.
+                If firstAddr + i <= lastAddr Then Continue For
+                Dim o As Integer = 7 + i * 11
+                Dim CardNo As UInt32 = CUInt(bg(o)) * 16777216UI + CUInt(bg(o + 1)) * 65536UI + CUInt(bg(o + 2)) * 256UI + bg(o + 3)
+                ' The time is yy MM dd HH mm ss, each byte's hex digits being the decimal digits.
+                Dim dt As New DateTime(2000 + CInt(Hex(bg(o + 4))), CInt(Hex(bg(o + 5))), CInt(Hex(bg(o + 6))), CInt(Hex(bg(o + 7))), CInt(Hex(bg(o + 8))), CInt(Hex(bg(o + 9))))
+                Dim tg As Integer = bg(o + 10)
+                Dim tn As String = getNoteTableName(McuId, dt)
+                If tn.Length = 0 Then tn = "FR_M_Note"
+                Dim cmd As New SqlClient.SqlCommand("INSERT INTO [" & tn & "] (MID, Card, DT, Tg) VALUES (@MID, @Card, @DT, @Tg)", cn2)
+                cmd.Parameters.AddWithValue("@MID", CInt(McuId))
+                cmd.Parameters.AddWithValue("@Card", CardNo.ToString)
+                cmd.Parameters.AddWithValue("@DT", dt)
+                cmd.Parameters.AddWithValue("@Tg", tg)
+                Try
+                    cmd.ExecuteNonQuery()
+                Catch ex As SqlClient.SqlException When ex.Number = 208
+                    ' A monthly table that does not exist yet is made from its X template.
+                    ExecuteSql(Split(NoteTableTemplate(McuId), "&")(0), tn)
+                    cmd.ExecuteNonQuery()
+                End Try
+                Dim exSql As String = IntoExTable(McuId, CardNo.ToString, dt, NoteExEn)
+                If exSql.Trim.Length > 0 Then
+                    Dim cmdEx As New SqlClient.SqlCommand(exSql, cn2)
+                    cmdEx.ExecuteNonQuery()
+                End If
+                lastAddr = firstAddr + i
+                MainForm.BeginInvoke(New dl_ShowNewNote(AddressOf MainForm.ShowNewNote), McuId, CardNo, dt, tg)
+            Next
+            If lastAddr >= 0 Then
+                McuNoteAddr(McuId) = lastAddr
+                Dim cmdA As New SqlClient.SqlCommand("UPDATE FR_M_McList SET nAddr = @nAddr, DT = GETDATE() WHERE MID = @MID", cn2)
+                cmdA.Parameters.AddWithValue("@nAddr", lastAddr)
+                cmdA.Parameters.AddWithValue("@MID", CInt(McuId))
+                cmdA.ExecuteNonQuery()
+                UdpSend(ReplyMcu(McuId, lastAddr), pk(1), pk(2))
+            End If
+            SyncLock KQNoteList
+                KQNoteList.Remove(1)
+            End SyncLock
+            Return True
+        Catch ex As Exception
+            WriteLog("保存记录(" & McuId.ToString & ")", ex.Message)
+            Return False
+        End Try
+    End Function
+    ''' <summary>The machine's record table name as set, before the date is applied.</summary>
+    Private Function NoteTableTemplate(McuId As UInt16) As String
+        Dim name As String = RWStr2INI("Server", "NoteTable")
+        If name.Length > 1 Then Return name
+        Return AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuTableNa).Text
+    End Function
+    ''' <summary>Shows a machine's item in frmKQ's list, on the form's thread.</summary>
+    Private Sub ShowMcu(itm As ListViewItem)
+        Try
+            MainForm.BeginInvoke(New Invoke_McuDa(AddressOf MainForm.UpMcuList), itm.Clone)
+        Catch ex As Exception
+            WriteLog("机器列表刷新", ex.Message)
+        End Try
+    End Sub
+    ''' <summary>Adds a machine to the list or changes it; an empty Ip keeps its address.</summary>
+    Public Sub UpdateMcuList(GName As String, MID As UInt16, Ip As String, Port As Integer, nAddr As Integer, SN As String, Place As String, TableName As String, GId As Integer)
+        Dim itm As ListViewItem = AllMcuDa(MID)
+        If itm Is Nothing OrElse CInt(itm.SubItems(AllMcuDaType.LVMcuPort).Text) < 0 Then
+            itm = New ListViewItem(New String() {"", MID.ToString, "", "0", "", "", "", "", "", "", ""}, 4)
+            itm.Name = "K_" & MID.ToString
+            itm.ForeColor = Color.Red
+        End If
+        itm.SubItems(AllMcuDaType.LVMcuGN).Text = GName
+        If Ip.Length > 0 Then
+            itm.SubItems(AllMcuDaType.LVMcuIp).Text = Ip
+            itm.SubItems(AllMcuDaType.LVMcuPort).Text = Port.ToString
+        End If
+        itm.SubItems(AllMcuDaType.LVMcuAddr).Text = nAddr.ToString
+        itm.SubItems(AllMcuDaType.LVMcuSN).Text = SN
+        itm.SubItems(AllMcuDaType.LVMcuPlace).Text = Place
+        itm.SubItems(AllMcuDaType.LVMcuTableNa).Text = TableName
+        itm.SubItems(AllMcuDaType.LVMcuGID).Text = GId.ToString
+        AllMcuDa(MID) = itm
+        ShowMcu(itm)
+    End Sub
+    ''' <summary>Takes a machine off the list: a negative port marks it removed.</summary>
+    Public Sub delMcuList(MID As UInt16)
+        UpMcuLastTime(MID, False)
+        If AllMcuDa(MID) Is Nothing Then Exit Sub
+        AllMcuDa(MID).SubItems(AllMcuDaType.LVMcuPort).Text = "-1"
+        ShowMcu(AllMcuDa(MID))
+    End Sub
+    ''' <summary>Marks a machine offline and takes it off OnLineLists.</summary>
+    Public Sub fallMcuList(MID As UInt16)
+        UpMcuLastTime(MID, False)
+        If AllMcuDa(MID) Is Nothing Then Exit Sub
+        AllMcuDa(MID).SubItems(AllMcuDaType.LVMcuIp).Text = ""
+        AllMcuDa(MID).SubItems(AllMcuDaType.LVMcuPort).Text = "0"
+        AllMcuDa(MID).ImageIndex = 4
+        AllMcuDa(MID).ForeColor = Color.Red
+        ShowMcu(AllMcuDa(MID))
     End Sub
     Public Delegate Sub dl_ShowNewNote(McuId As UInt16, CardNo As UInt32, dt As DateTime, tg As Integer)
     Public Delegate Function dl_ReIntInvoke() As Integer

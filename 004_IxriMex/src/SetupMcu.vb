@@ -118,7 +118,7 @@ Partial Class SetupMcu
                 ' the row is retried on a later pass.
                 If cmdNew(dr("MID")) <= 0 Then
                     Try
-                        If Not AxKQJ1.EnrolModeSel(dr("MID"), dr("EnrolMode")) Then Exit Try
+                        If Not AxKQJ1.EnrolModeSel(dr("MID"), dr("EnrolMode"), False) Then Exit Try
 
                         ' Each step builds one command through AxKQJ1, then captures its bytes and
                         ' id. NextId chains the packets: cmd(0) leads to packet 2, and so on.
@@ -151,17 +151,17 @@ Partial Class SetupMcu
                         cmd(5).CmdId = AxKQJ1.SendDaId
                         cmd(5).SqlStr = ""
                         cmd(5).NextId = 7
-                        If Not AxKQJ1.BackLight(dr("MID"), dr("Backlit")) Then Exit Try
+                        If Not AxKQJ1.BackLight(dr("MID"), dr("Backlit"), False) Then Exit Try
                         cmd(6).cb = AxKQJ1.InceptAnnal(AlveRel.InceptType.McAnswer, 0)
                         cmd(6).CmdId = AxKQJ1.SendDaId
                         cmd(6).SqlStr = ""
                         cmd(6).NextId = 8
-                        If Not AxKQJ1.VolumeAdjust(dr("MID"), dr("Volume")) Then Exit Try
+                        If Not AxKQJ1.VolumeAdjust(dr("MID"), dr("Volume"), False) Then Exit Try
                         cmd(7).cb = AxKQJ1.InceptAnnal(AlveRel.InceptType.McAnswer, 0)
                         cmd(7).CmdId = AxKQJ1.SendDaId
                         cmd(7).SqlStr = ""
                         cmd(7).NextId = 9
-                        If Not AxKQJ1.TimeAdjust(dr("MID"), dr("Timeju")) Then Exit Try
+                        If Not AxKQJ1.TimeAdjust(dr("MID"), dr("Timeju"), False) Then Exit Try
 
                         cmd(8).cb = AxKQJ1.InceptAnnal(AlveRel.InceptType.McAnswer, 0)
                         cmd(8).CmdId = AxKQJ1.SendDaId
@@ -233,9 +233,9 @@ Partial Class SetupMcu
                                 ' the command was not built.
                                 If AxKQJ1.DoorHolidayGroup(dr("MID"), dr("Id").ToString.PadLeft(2, "0") & "-" & Format(dr("HDate"), "MM-dd") & "-" & dr("HType").ToString.PadLeft(2, "0"), False) = "" Then Exit Try
                             Case "FR_M_DTime".ToLower
-                                If AxKQJ1.DoorTimeGroup(dr("MID"), dr("Id").ToString.PadLeft(2, "0") & "-" & dr("TimeA").ToString.PadLeft(2, "0") & "-" & dr("TimeB").ToString.PadLeft(2, "0")) = "" Then Exit Try
+                                If AxKQJ1.DoorTimeGroup(dr("MID"), dr("Id").ToString.PadLeft(2, "0") & "-" & dr("TimeA").ToString.PadLeft(2, "0") & "-" & dr("TimeB").ToString.PadLeft(2, "0"), False) = "" Then Exit Try
                             Case "FR_M_TZone".ToLower
-                                If AxKQJ1.DoorZoneGroup(dr("MID"), dr("Id").ToString.PadLeft(2, "0") & " " & dr("tz1").ToString.PadLeft(2, "0") & " " & dr("tz2").ToString.PadLeft(2, "0") & " " & dr("tz3").ToString.PadLeft(2, "0") & " " & dr("tz4").ToString.PadLeft(2, "0")) = "" Then Exit Try
+                                If AxKQJ1.DoorZoneGroup(dr("MID"), dr("Id").ToString.PadLeft(2, "0") & " " & dr("tz1").ToString.PadLeft(2, "0") & " " & dr("tz2").ToString.PadLeft(2, "0") & " " & dr("tz3").ToString.PadLeft(2, "0") & " " & dr("tz4").ToString.PadLeft(2, "0"), False) = "" Then Exit Try
                             Case "FR_M_Group".ToLower
                                 Dim id As String = dr("Id").ToString.PadLeft(2, "0")
                                 ' Row columns 2 to 16 are sent in table order, so the column
@@ -243,7 +243,7 @@ Partial Class SetupMcu
                                 For j As Integer = 2 To 16
                                     id &= " " & dr(j).ToString.PadLeft(2, "0")
                                 Next
-                                If AxKQJ1.DoorGGroup(dr("MID"), id) = "" Then Exit Try
+                                If AxKQJ1.DoorGGroup(dr("MID"), id, False) = "" Then Exit Try
                             Case Else
                                 Exit Try
                         End Select
@@ -361,7 +361,7 @@ Partial Class SetupMcu
                 cmd2.NextId = cmd.NextId
                 ' The send is recorded under its command id so that McuAnswerCmd can find the
                 ' packet's SqlStr and NextId when the acknowledgement arrives.
-                UpClientCmdId(MakeCmdId(cmd.cb, McIp.Ip, McIp.Port), cmd2)
+                UpClientCmdId(MakeCmdId(cmd.cb, McIp.Ip, McIp.Port, False), cmd2)
             End If
         Catch ex As Exception
             ' Any failure here drops the terminal's queue rather than leaving it stuck.
@@ -446,13 +446,13 @@ Partial Class SetupMcu
         End Try
     End Sub
 
-    Private Sub AxKQJ1_SendACKEvent(ByVal Send_Id As Integer, ByVal ErrId As Integer)
+    Private Sub AxKQJ1_SendACKEvent(ByVal Send_Id As Integer, ByVal ErrId As Integer) Handles AxKQJ1.SendACKEvent
         If ErrId = -2 Then
             AxKQJ1.SendDaId = -2
         Else
         End If
     End Sub
-    Private Sub AxKQJ2_SendACKEvent(ByVal Send_Id As Integer, ByVal ErrId As Integer)
+    Private Sub AxKQJ2_SendACKEvent(ByVal Send_Id As Integer, ByVal ErrId As Integer) Handles AxKQJ2.SendACKEvent
         If ErrId = -2 Then
             AxKQJ2.SendDaId = -2
         Else
@@ -466,8 +466,15 @@ Start_We:
         Try
             If Not OpenMsSqlConn(cn1) Then Exit Sub
             If McuId = 0 Then AutoUpdateMcuList()
-            ' A single terminal is refilled only when its queue is idle.
-            If McuId = 0 Or cmdNew(McuId) = 0 Then FR_M_EmpList(McuId)
+            ' A single terminal is refilled only when its queue is idle. Settings go first, then
+            ' the six tables, then the card list.
+            If McuId = 0 Or cmdNew(McuId) = 0 Then
+                FR_M_Setting(McuId)
+                For dIndex As Integer = 0 To 5
+                    FR_M_Tables(McuId, dIndex)
+                Next
+                FR_M_EmpList(McuId)
+            End If
         Catch ex As Exception
             CloseSqlConn(cn1, True)
             If i = 0 Then

@@ -30,7 +30,8 @@ Partial Module Socket1Thread
         Try
             Dim nPort As Integer = netda(0)
             UdpS1 = New Net.Sockets.UdpClient(New Net.IPEndPoint(System.Net.IPAddress.Any, nPort))
-            UdpS1.Client.IOControl(-1744830452, New Byte() {0}, New Byte() {})
+            ' SIO_UDP_CONNRESET exists only on Windows.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then UdpS1.Client.IOControl(-1744830452, New Byte() {0}, New Byte() {})
             Dim RemoteIpEndPoint As New Net.IPEndPoint(System.Net.IPAddress.Parse("255.255.255.255"), nPort)
             While True
                 Dim receiveBytes As Byte() = UdpS1.Receive(RemoteIpEndPoint)

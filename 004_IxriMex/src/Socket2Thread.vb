@@ -111,7 +111,8 @@ Module Socket2Thread
         Try
             Dim nPort As Integer = netda(0)
             UdpS2 = New Net.Sockets.UdpClient(New Net.IPEndPoint(System.Net.IPAddress.Any, nPort))
-            UdpS2.Client.IOControl(-1744830452, New Byte() {0}, New Byte() {})
+            ' SIO_UDP_CONNRESET exists only on Windows.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then UdpS2.Client.IOControl(-1744830452, New Byte() {0}, New Byte() {})
 
             Dim RemoteIpEndPoint As New Net.IPEndPoint(System.Net.IPAddress.Any, nPort)
             While True

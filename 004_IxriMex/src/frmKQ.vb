@@ -518,6 +518,18 @@ L2:     ' 正常完成
         End Try
     End Sub
 
+    Private Sub frmKQ_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        On Error Resume Next
+        ' What the form leaves undone until it closes: the tab and column widths are kept, the two
+        ' worker forms are closed on their own threads, and the sockets are closed.
+        DataManage.RWStr2INI("Server", "TabSelect", TabControl1.SelectedIndex.ToString, True, "")
+        SetTableWidth(True)
+        If SetupData IsNot Nothing Then SetupData.BeginInvoke(New dl_Invoke(AddressOf SetupData.CloseForm))
+        If DataThread IsNot Nothing Then DataThread.BeginInvoke(New dl_Invoke(AddressOf Close_DataTh))
+        Socket1Thread.UdpS1.Close()
+        Socket2Thread.UdpS2.Close()
+    End Sub
+
     Private Sub frmKQ_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         System.Threading.Thread.CurrentThread.Name = "主线程"
 
@@ -818,7 +830,7 @@ L0:
                 ' the reply.
                 If Int(ComboBoxM1.Text) = 0 Then ComboBoxM1.Text = Int(Mid(sRet, InStr(sRet, "ID:") + 3, 3))
             Else
-                MsgBox(AxSELNERA.GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSELNERA.get_GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -830,7 +842,7 @@ L0:
             If AxSELNERA.S_RESET(Int(ComboBoxM1.Text)) Then
 
             Else
-                MsgBox(AxSELNERA.GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSELNERA.get_GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -838,10 +850,10 @@ L0:
     End Sub
     Private Sub cmdInitM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInitM.Click
         Try
-            If AxSELNERA.InitMachine(Int(ComboBoxM1.Text), AlveRel.MCUInitType.All) Then
+            If AxSELNERA.InitMachine(Int(ComboBoxM1.Text), AlveRel.MCUInitType.mInitValA) Then
                 MsgBox("操作完成,OK!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSELNERA.GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSELNERA.get_GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -866,7 +878,7 @@ L0:
             If bRet Then
                 MsgBox("操作完成,OK!" & vbCrLf & "重启后生效!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSELNERA.GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSELNERA.get_GetErrMessage(AxSELNERA.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
