@@ -351,7 +351,6 @@ Partial Class SetupMcu
             Dim cmd As usCmdPacket = CmdLists(e.ToString)(0)(cmdNew(e) - 1)
             Dim McIp As IpAndPort = getMcuIpPort(e)
             If McIp.Port > 0 Then
-                UdpSend(cmd.cb, McIp.Ip, McIp.Port)
                 Dim cmd2 As New usCmd2Packet
                 cmd2.Ip = "127.0.0.1"
                 cmd2.Port = CType(UdpS1.Client.LocalEndPoint, Net.IPEndPoint).Port
@@ -362,6 +361,8 @@ Partial Class SetupMcu
                 ' The send is recorded under its command id so that McuAnswerCmd can find the
                 ' packet's SqlStr and NextId when the acknowledgement arrives.
                 UpClientCmdId(MakeCmdId(cmd.cb, McIp.Ip, McIp.Port, False), cmd2)
+                ' Sent after it is recorded, so that an answer cannot arrive before its command.
+                UdpSend(cmd.cb, McIp.Ip, McIp.Port)
             End If
         Catch ex As Exception
             ' Any failure here drops the terminal's queue rather than leaving it stuck.

@@ -42,14 +42,13 @@ Module Socket2Thread
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)
                         Exit Sub
                     Else
-                        UdpSend(receiveBytes, mi.Ip, mi.Port)
-
                         Dim mea As New usAddrPacket
                         mea.Ip = Ip
                         mea.Port = Port
                         mea.t = Now
                         mea.Mid = 0
                         UpClientCmdId(FRMcuCMD.MakeCmdId(receiveBytes, mi.Ip, mi.Port, False), mea)
+                        UdpSend(receiveBytes, mi.Ip, mi.Port)
                     End If
                     Exit Sub
                 End If

@@ -1,0 +1,140 @@
+<Collection("server")>
+Public Class ServerTests
+    Private ReadOnly s As ServerFixture
+
+    Public Sub New(fixture As ServerFixture)
+        s = fixture
+    End Sub
+
+    Private Function OnForm(Of T)(f As Func(Of T)) As T
+        Return s.Form.Invoke(f)
+    End Function
+
+    <Fact>
+    Public Sub StartShowsTheMachineListAndServes()
+        Assert.StartsWith("FR设备在线管理 v", s.Form.Text)
+        Assert.True(OnForm(Function() s.Form.ListView1.Items.ContainsKey("K_5") And s.Form.ListView1.Items.ContainsKey("K_6")))
+        Assert.Equal("SN00000005", AllMcuDa(5).SubItems(AllMcuDaType.LVMcuSN).Text)
+        Assert.Equal(s.Port, CType(Socket1Thread.UdpS1.Client.LocalEndPoint, IPEndPoint).Port)
+        Assert.Equal(s.Port + 1, CType(Socket2Thread.UdpS2.Client.LocalEndPoint, IPEndPoint).Port)
+    End Sub
+
+    <Fact>
+    Public Sub HeartbeatBringsAMachineOnlineAndUnknownOnesAreIgnored()
+        Using t As New TestTerminal(s.Port), other As New TestTerminal(s.Port)
+            t.Heartbeat(6, "SN00000006")
+            ServerFixture.WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
+            Assert.Equal("127.0.0.1", AllMcuDa(6).SubItems(AllMcuDaType.LVMcuIp).Text)
+            Assert.True(OnLineLists.Contains("6"))
+            ' A wrong SN and a machine not in the list change nothing.
+            other.Heartbeat(6, "SN99999999")
+            other.Heartbeat(7, "SN00000007")
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(t.LocalPort.ToString, AllMcuDa(6).SubItems(AllMcuDaType.LVMcuPort).Text)
+            Assert.Null(AllMcuDa(7))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RecordsAreStoredShownAcknowledgedAndNotStoredTwice()
+        s.Form.Invoke(New MethodInvoker(Sub() s.Form.TabControl1.SelectedIndex = 0))
+        Using t As New TestTerminal(s.Port)
+            Dim a As Byte() = TestTerminal.Record(123456, New Date(2026, 12, 1, 8, 30, 5), 1)
+            Dim b As Byte() = TestTerminal.Record(4000000000UI, New Date(2026, 12, 1, 8, 31, 0), 2)
+            For i As Integer = 1 To 2
+                t.Records(5, 0, a, b)
+                Dim ack As Byte() = t.Receive()
+                Assert.Equal(&H4A, ack(13))
+                Assert.Equal(New Byte() {1, 0, 0}, ack.Skip(14).Take(3).ToArray())
+            Next
+        End Using
+        Assert.Equal(2, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note WHERE MID = 5"))
+        Assert.Equal(1, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note WHERE Card = '4000000000' AND Tg = 2 AND DT = '2026-12-01 08:31:00.000'"))
+        Assert.Equal(1, ServerFixture.Exec("SELECT nAddr FROM FR_M_McList WHERE MID = 5"))
+        ServerFixture.WaitFor(Function() OnForm(Function() s.Form.DataGridView1.Rows.Count >= 2 AndAlso s.Form.DataGridView1.Rows(0).Cells("卡号").Value.ToString = "4000000000"))
+    End Sub
+
+    <Fact>
+    Public Sub MonthlyRecordTableIsMadeFromItsTemplate()
+        Using t As New TestTerminal(s.Port)
+            t.Records(6, 0, TestTerminal.Record(55, New Date(2026, 11, 3, 9, 0, 0), 0))
+            t.Receive()
+        End Using
+        Assert.Equal(1, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note202611 WHERE MID = 6 AND Card = '55'"))
+    End Sub
+
+    <Fact>
+    Public Sub CardEnrolRequestIsAnsweredWithTheCardOrIllegal()
+        Using t As New TestTerminal(s.Port)
+            t.Send(TestTerminal.Own(&HF3, 0, 5, New Byte() {0, 1, &HE2, &H40}))
+            Dim f As Byte() = t.Receive()
+            Assert.Equal(&H45, f(13))
+            Assert.Equal(New Byte() {0, 1, &HE2, &H40}, f.Skip(16).Take(4).ToArray())
+            Assert.Contains("张三", Text.Encoding.Default.GetString(f))
+            t.Send(TestTerminal.Own(&HF3, 0, 5, New Byte() {0, 0, 3, &HE7}))
+            f = t.Receive()
+            Assert.Equal(&H4C, f(13))
+            Assert.Contains("-非法卡-", Text.Encoding.Default.GetString(f))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientCommandReachesTheTerminalAndItsAnswerTheClient()
+        Using t As New TestTerminal(s.Port), client As New TestTerminal(s.Port + 1)
+            t.Heartbeat(6, "SN00000006")
+            ServerFixture.WaitFor(Function() AllMcuDa(6).SubItems(AllMcuDaType.LVMcuPort).Text = t.LocalPort.ToString)
+            Dim cmd As Byte() = FRMcuCMD.SendTextToMcu(6, "hi", 1)
+            client.Send(cmd)
+            Dim got As Byte() = t.Receive()
+            Assert.Equal(cmd, got)
+            t.Answer(got, 0)
+            Dim reply As Byte() = client.Receive()
+            Assert.Equal(FRMcuCMD.MakeCmdId(cmd, "", 0, False), FRMcuCMD.MakeCmdId(reply, "", 0, True))
+            ' A machine that is not online is answered by the server with error 8.
+            client.Send(FRMcuCMD.SendTextToMcu(9, "hi", 1))
+            Assert.Equal(8, client.Receive()(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseRowsReachTheTerminalAndTheirAnswersRunTheirSql()
+        Using t As New TestTerminal(s.Port)
+            t.Heartbeat(5, "SN00000005")
+            Dim codes As New List(Of Byte)
+            Do While codes.Count < 20
+                Dim f As Byte() = t.Receive()
+                If f(13) = &H4A Then Continue Do
+                codes.Add(f(13))
+                t.Answer(f, 0)
+                If f(13) = &H45 Then Exit Do
+            Loop
+            ' The setting row: enrol mode, four IO settings, door time, backlight, volume and time
+            ' adjustment, all written; then the queued card.
+            Assert.Equal(New Byte() {&H4D, &H4F, &H4F, &H4F, &H4F, &H44, &H42, &H56, &H41, &H45}, codes.ToArray())
+        End Using
+        ServerFixture.WaitFor(Function() ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Emp_T") = 0)
+        Assert.Equal(False, ServerFixture.Exec("SELECT AutoUp FROM FR_M_Setting WHERE MID = 5") <> 0)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickSendsTheSelfTest()
+        Using t As New TestTerminal(s.Port)
+            t.Heartbeat(6, "SN00000006")
+            ServerFixture.WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
+            s.Form.Invoke(New MethodInvoker(Sub()
+                                                s.Form.ListView1.Items("K_6").Selected = True
+                                                GetType(frmKQ).GetMethod("ListView1_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s.Form, {s.Form.ListView1, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+                                            End Sub))
+            Dim f As Byte() = t.Receive()
+            Assert.Equal(&H4A, f(13))
+            Assert.Equal(6, f(9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ErrorsGoToTheDayLog()
+        WriteLog("测试", "disk full")
+        Dim log As String = Path.Combine(Application.StartupPath, "log", Now.ToString("yyyyMMdd") & ".txt")
+        Assert.Contains("disk full", File.ReadAllText(log))
+    End Sub
+End Class
