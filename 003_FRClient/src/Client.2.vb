@@ -89,7 +89,7 @@ Partial Friend Class Client
         If bWrite Then
             str1 = ""
             For i = 1 To 8
-                str1 = str1 + GroupBox1.Controls("ComboBox" + i.ToString).Text + ","
+                str1 = str1 + Me.Controls.Find("ComboBox" + i.ToString, True)(0).Text + ","
             Next
 
             str1 = str1 + CheckBox1.Checked.ToString
@@ -100,7 +100,7 @@ Partial Friend Class Client
             Dim strAry1() As String
             strAry1 = Split(old_userdata1, ",")
             For i = 1 To 8
-                GroupBox1.Controls("ComboBox" + i.ToString).Text = strAry1(i - 1)
+                Me.Controls.Find("ComboBox" + i.ToString, True)(0).Text = strAry1(i - 1)
             Next
             CheckBox1.Checked = CBool(strAry1(8))
         End If
@@ -399,6 +399,8 @@ Partial Friend Class Client
                 Dim SCB_C As New SqlCommandBuilder(cDataAdapter(Idx))
                 '更新所有更改过的行
                 cDataAdapter(Idx).Update(uDataTable(Idx).GetChanges)
+                ' The rows written are now the table's own, so the next save writes only new changes.
+                uDataTable(Idx).AcceptChanges()
 
                 SCB_C.Dispose()
             End If
@@ -552,11 +554,38 @@ Partial Friend Class Client
     End Sub
 
     Private Sub ToolStripSplitButton1_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripSplitButton1.ButtonClick
-
+        ' 删除: the rows of the selected cells go, and the save writes that to the database.
+        Dim Idx As Integer = TabControl1.SelectedIndex
+        If Idx >= UpTables.Length Then Exit Sub
+        Dim dgv As DataGridView = TabControl1.Controls("TabPage" & (Idx + 1).ToString).Controls("DataGridView" & (Idx + 1).ToString)
+        For Each r As DataGridViewRow In dgv.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) c.OwningRow).Distinct().ToArray()
+            If Not r.IsNewRow Then dgv.Rows.Remove(r)
+        Next
+        LoadTables(Idx, 2)
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
+        ' 全部删除: every row of the current tab goes.
+        Dim Idx As Integer = TabControl1.SelectedIndex
+        If Idx >= UpTables.Length Then Exit Sub
+        Dim dgv As DataGridView = TabControl1.Controls("TabPage" & (Idx + 1).ToString).Controls("DataGridView" & (Idx + 1).ToString)
+        Dim dt As DataTable = TryCast(dgv.DataSource, DataTable)
+        If dt Is Nothing Then Exit Sub
+        For Each r As DataRow In dt.Rows.Cast(Of DataRow).ToArray()
+            If r.RowState <> DataRowState.Deleted Then r.Delete()
+        Next
+        LoadTables(Idx, 2)
+    End Sub
 
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        ' GPRS机器: the local IP is not used, so its box shows 0.0.0.0 until unchecked.
+        ComboBox4.Enabled = Not CheckBox1.Checked
+        If ComboBox4.Enabled = False Then
+            ComboBox4.Tag = ComboBox4.Text
+            ComboBox4.Text = "0.0.0.0"
+        ElseIf ComboBox4.Tag IsNot Nothing Then
+            ComboBox4.Text = ComboBox4.Tag
+        End If
     End Sub
 
 End Class

@@ -12,7 +12,7 @@ Partial Friend Class Client
         Dim dgv As DataGridView = sender.Parent
         ' Mid from position 4 strips the three-character "Ck_" prefix to get the column name, so
         ' "Ck_MID" maps back to column "MID".
-        Dim columnIndex As Integer = dgv.Columns(Mid(sender.name, 4, 99)).Index
+        Dim columnIndex As Integer = dgv.Columns(Strings.Mid(sender.name, 4, 99)).Index
         Dim i As Integer
         For i = 0 To dgv.Rows.Count - 1
             ' The new-row placeholder is skipped. EndEdit commits the values so an open editor
@@ -71,7 +71,7 @@ Partial Friend Class Client
             If TestMsg <> "" Then
                 MsgBox("操作完成,OK!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -81,7 +81,7 @@ Partial Friend Class Client
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' For connect modes other than Server and CSServer, the user must answer Yes (the default
         ' button is No) and enter the password before anything is written.
-        If (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.Server) And (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.CSServer) Then
+        If (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.cn_comm) And (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.cn_tcip) Then
             If MessageBox.Show("服务器模式不允许更改服务器参数" & vbCrLf & "注意:更改服务器参后机器可能再也无法连接!" & vbCrLf & "是否继续要更改???", "Message", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.Yes Then
                 Exit Sub
             Else
@@ -95,7 +95,7 @@ Partial Friend Class Client
         Try
             'IP最后一段为MODID
             Dim IP As String = ComboBox4.Text
-            IP = Mid(IP, 1, InStrRev(IP, ".")) & Int(ComboBox1.Text) Mod 256
+            IP = Strings.Mid(IP, 1, InStrRev(IP, ".")) & Int(ComboBox1.Text) Mod 256
             bFlag = AxSPKQJ.IPUp(Int(ComboBox1.Text), IP, 0, ComboBox5.Text)
             ' HostSetup runs only after IPUp succeeds. A failure in either one reports the
             ' controller's ErrNumber.
@@ -103,7 +103,7 @@ Partial Friend Class Client
             If bFlag Then
                 MsgBox("操作完成,OK!" & vbCrLf & "重启后生效!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -113,11 +113,11 @@ Partial Friend Class Client
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Try
             Dim bFlag As Boolean
-            bFlag = AxSPKQJ.InitMachine(Int(ComboBox1.Text), AlveRel.MCUInitType.RegRPT)
+            bFlag = AxSPKQJ.InitMachine(Int(ComboBox1.Text), AlveRel.MCUInitType.mInitValA)
             If bFlag Then
                 MsgBox("操作完成,OK!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -133,7 +133,7 @@ Partial Friend Class Client
             If strTest <> "" Then
                 ListBox1.Items.Add(ComboBox1.Text & Chr(9) & strTest)
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -151,7 +151,7 @@ Partial Friend Class Client
             If bFlag Then
                 MsgBox("操作完成,OK!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
@@ -165,7 +165,7 @@ Partial Friend Class Client
             If bFlag Then
                 MsgBox("操作完成,OK!", MsgBoxStyle.Information, "Message")
             Else
-                MsgBox(AxSPKQJ.GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
+                MsgBox(AxSPKQJ.get_GetErrMessage(AxSPKQJ.ErrNumber), MsgBoxStyle.Critical, "ERROR")
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
