@@ -9,9 +9,12 @@ gcc -shared -fPIC -O2 -o stubs/win32/bin/libkernel32.so stubs/win32/kernel32.c
 gcc -shared -fPIC -O2 -o stubs/win32/bin/libuser32.so stubs/win32/user32.c
 dotnet build FR.sln
 if [ "${1:-}" = test ]; then
-    if [ -z "${DISPLAY:-}" ]; then
-        xvfb-run -a dotnet test FR.sln --no-build
-    else
-        dotnet test FR.sln --no-build
-    fi
+    # One test project at a time: FRClient's tests start programs that look for each other.
+    run=""
+    [ -z "${DISPLAY:-}" ] && run="xvfb-run -a"
+    status=0
+    for t in 002_AxAlveRel/tests 004_IxriMex/tests 003_FRClient/tests; do
+        timeout 900 $run dotnet test "$t" --no-build || status=1
+    done
+    exit $status
 fi

@@ -387,9 +387,12 @@ Partial Friend Class Client
 
             ElseIf OperationType = 1 Then
 
+                ' The grid lets go of the table while it is refilled, so it shows the new rows.
+                UDaGridView.DataSource = Nothing
                 uDataTable(Idx).Clear()
                 '更新数据集
                 cDataAdapter(Idx).Fill(uDataTable(Idx))
+                UDaGridView.DataSource = uDataTable(Idx)
             End If
 
             If OperationType = 2 Then
@@ -442,7 +445,8 @@ Partial Friend Class Client
         cnn.Dispose()
 
         cnn = Nothing
-        UserDataLoad(True)
+        ' A second FRClient closes before it has read the settings: it leaves them as they are.
+        If old_userdata1 IsNot Nothing Then UserDataLoad(True)
 
     End Sub
 
@@ -559,7 +563,7 @@ Partial Friend Class Client
         If Idx >= UpTables.Length Then Exit Sub
         Dim dgv As DataGridView = TabControl1.Controls("TabPage" & (Idx + 1).ToString).Controls("DataGridView" & (Idx + 1).ToString)
         For Each r As DataGridViewRow In dgv.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) c.OwningRow).Distinct().ToArray()
-            If Not r.IsNewRow Then dgv.Rows.Remove(r)
+            If Not r.IsNewRow Then CType(r.DataBoundItem, DataRowView).Delete()
         Next
         LoadTables(Idx, 2)
     End Sub

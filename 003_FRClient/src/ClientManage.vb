@@ -51,7 +51,9 @@ Module ClientManage
     Public Function RunningInstance() As Process
         Dim current As Process = Process.GetCurrentProcess()
         Dim exe As String = IO.Path.GetFileName(Application.ExecutablePath)
-        For Each p As Process In Process.GetProcessesByName(current.ProcessName)
+        ' Mono names its own process after the program and the others mono-sgen, so every process
+        ' is looked at.
+        For Each p As Process In Process.GetProcesses()
             If p.Id <> current.Id AndAlso ProgramOf(p).Contains(exe) Then Return p
         Next
         Return Nothing

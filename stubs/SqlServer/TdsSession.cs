@@ -198,7 +198,11 @@ public sealed class TdsSession
         }
         var prms = new Dictionary<string, object>();
         for (int i = 2; i < values.Count; i++) prms[values[i].Key] = values[i].Value;
+        // SET options inside sp_executesql last only for that call, as in SQL Server.
+        bool fmtOnlyBefore = this.fmtOnly, browseBefore = this.browse;
         bool failed = this.Execute(Convert.ToString(values[0].Value), prms, w, 0xFF) == -2;
+        this.fmtOnly = fmtOnlyBefore;
+        this.browse = browseBefore;
         w.U8(0x79);
         w.U32(0);
         w.Bytes(Done(0xFE, (ushort)(failed ? DoneError : 0), 0, 0));

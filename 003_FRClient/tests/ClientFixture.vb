@@ -1,0 +1,176 @@
+''' <summary>
+''' FRClient as it runs: the SQL Server stand-in on a free port with the tables of mcu.sql, user
+''' admin (machines 5 and 6 are admin's, 9 another user's), Config.ini in the program's start
+''' folder, a terminal on the UDP address of serial port COM1 (SELNERA_COM1), and the Client form
+''' on its own UI thread.
+''' </summary>
+Public Class ClientFixture
+    Implements IDisposable
+
+    Friend Form As Client
+    Public StartTab As Integer
+    Public ReadOnly Root As String
+    Public ReadOnly Terminal As New FakeTerminal()
+    Private ReadOnly sql As Process
+    Private ReadOnly ui As Threading.Thread
+
+    Public Sub New()
+        Root = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(Root, "FR.sln"))
+            Root = Path.GetDirectoryName(Root.TrimEnd("/"c))
+        Loop
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim sqlPort As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Dim db As String = Path.Combine(Path.GetTempPath(), "frc-" & Guid.NewGuid().ToString("N") & ".db")
+        sql = Process.Start(New ProcessStartInfo("dotnet", """" & Path.Combine(Root, "stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll") & """ --port " & sqlPort & " --db " & db) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        sql.StandardOutput.ReadLine()
+        Dim conn As String = "Data Source=127.0.0.1," & sqlPort & ";Initial Catalog=MCU;User ID=sa;Password=sa;"
+        For Each q As String In Split(File.ReadAllText(Path.Combine(Root, "004_IxriMex/src/mcu.sql")), "GO" & vbCrLf)
+            If q.Trim.Length > 0 Then Exec(conn, q)
+        Next
+        Exec(conn, "INSERT INTO FR_M_User (UserName, Pwd) VALUES ('admin', '1234')")
+        Exec(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (5, 'SN00000005', 'admin')")
+        Exec(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (9, 'SN00000009', 'other')")
+        Exec(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (5, '111', N'张三')")
+        Exec(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (9, '999', N'外人')")
+        File.Delete(Path.Combine(Application.StartupPath, "Config.ini"))
+        RWStr2INI("Server", "DatabaseConnection", conn, True)
+        RWStr2INI("Server", "CUserName", "admin:1234", True)
+        RWStr2INI("Temp", "userda1", "7,1,9600,0.0.0.0,000000,0.0.0.0,8788,0.0.0.0,True", True)
+        Environment.SetEnvironmentVariable("SELNERA_COM1", "127.0.0.1:" & Terminal.Port)
+        ui = New Threading.Thread(Sub()
+                                      Form = New Client
+                                      Application.Run(Form)
+                                  End Sub)
+        ui.IsBackground = True
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        WaitFor(Function() Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso cnn IsNot Nothing AndAlso cnn.State = ConnectionState.Open)
+        ' Client_Load hides the form while it loads and shows it at its end.
+        WaitFor(Function() OnForm(Function() Form.Visible))
+        StartTab = OnForm(Function() Form.TabControl1.SelectedIndex)
+    End Sub
+
+    Public Shared Function Exec(conn As String, q As String) As Object
+        Dim cn As New SqlClient.SqlConnection(conn)
+        cn.Open()
+        Try
+            Return New SqlClient.SqlCommand(q, cn).ExecuteScalar()
+        Finally
+            cn.Close()
+        End Try
+    End Function
+
+    Public Function Exec(q As String) As Object
+        Return Exec(sqlConnStr, q)
+    End Function
+
+    Public Shared Sub WaitFor(cond As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(20)
+        Do Until cond()
+            If Now > until Then Throw New TimeoutException()
+            Threading.Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Public Function OnForm(Of T)(f As Func(Of T)) As T
+        Return Form.Invoke(f)
+    End Function
+
+    Public Sub OnForm(a As Action)
+        Form.Invoke(a)
+    End Sub
+
+    ''' <summary>
+    ''' Runs a user's action on the form's thread and answers the dialog it opens: input boxes get
+    ''' the text given, message boxes Yes or OK. Returns the message box's caption and text.
+    ''' </summary>
+    Public Function Dialog(act As Action, Optional input As String = Nothing) As String
+        Form.BeginInvoke(act)
+        Dim said As String = Nothing
+        WaitFor(Function() OnForm(Function()
+                                       For Each f As Form In Application.OpenForms
+                                           If f Is Form OrElse Not f.Visible Then Continue For
+                                           Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           If text IsNot Nothing Then
+                                               said = f.Text & "|" & text.GetValue(f)
+                                               Dim buttons As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                               f.DialogResult = If(buttons = MessageBoxButtons.YesNo Or buttons = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK)
+                                           Else
+                                               Dim box As TextBox = f.Controls.OfType(Of TextBox).FirstOrDefault()
+                                               If box IsNot Nothing Then box.Text = input
+                                               said = "input"
+                                               If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
+                                           End If
+                                           Return True
+                                       Next
+                                       Return False
+                                   End Function))
+        Return said
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            OnForm(Sub() Form.Close())
+            ui.Join(10000)
+            Terminal.Dispose()
+            sql.Kill()
+            File.Delete(Path.Combine(Application.StartupPath, "Config.ini"))
+        Catch ex As Exception
+        End Try
+    End Sub
+End Class
+
+''' <summary>A terminal on loopback: answers each command frame (F6, FRMcuCMD.InputReply's layout).</summary>
+Public Class FakeTerminal
+    Implements IDisposable
+
+    Public ReadOnly Udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+    Public ReadOnly Codes As New List(Of Byte)
+    Public Silent As Boolean
+    Public Data As Byte() = Text.Encoding.ASCII.GetBytes("ID:007 SN:SN00000007")
+
+    Public Sub New()
+        Dim t As New Threading.Thread(Sub()
+                                          Try
+                                              Do
+                                                  Dim from As New IPEndPoint(IPAddress.Any, 0)
+                                                  Dim f As Byte() = Udp.Receive(from)
+                                                  SyncLock Codes
+                                                      Codes.Add(f(13))
+                                                  End SyncLock
+                                                  If Silent Then Continue Do
+                                                  Dim r(Math.Max(8, CInt(f(11))) - 1) As Byte
+                                                  r(0) = &HF6
+                                                  Array.Copy(f, 9, r, 1, 5)
+                                                  r(2) = 0
+                                                  Array.Copy(Data, 0, r, 6, Math.Min(Data.Length, r.Length - 8))
+                                                  Dim crc As Integer = AlveRel.SELNERAControl.CRC16(r, 0, r.Length - 3)
+                                                  r(r.Length - 2) = crc Mod 256
+                                                  r(r.Length - 1) = crc \ 256
+                                                  Udp.Send(r, r.Length, from)
+                                              Loop
+                                          Catch ex As Exception
+                                          End Try
+                                      End Sub)
+        t.IsBackground = True
+        t.Start()
+    End Sub
+
+    Public ReadOnly Property Port As Integer
+        Get
+            Return CType(Udp.Client.LocalEndPoint, IPEndPoint).Port
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Udp.Close()
+    End Sub
+End Class
+
+<CollectionDefinition("client")>
+Public Class ClientCollection
+    Implements ICollectionFixture(Of ClientFixture)
+End Class
