@@ -20,14 +20,14 @@ Partial Class SetupMcu
 
     Private Sub UpCmdList(ByVal McuId As UInt16, ByRef cmd As Object)
         Try
-            ' Remove throws when the key is absent, and this Try swallows that. cmdNew is already
-            ' 0 by then either way.
+            ' Remove throws when the key is absent; the Catch returns as well, so cmdNew stays 0.
             If cmd Is Nothing Then
                 cmdNew(McuId) = 0
                 CmdLists.Remove(McuId.ToString)
                 Return
             End If
         Catch ex As Exception
+            Return
         End Try
         ' cmdNew is the 1-based position of the packet to send next, and 0 means idle. Add throws
         ' on a duplicate key, so callers must check cmdNew first.

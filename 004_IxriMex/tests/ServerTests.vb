@@ -137,4 +137,28 @@ Public Class ServerTests
         Dim log As String = Path.Combine(Application.StartupPath, "log", Now.ToString("yyyyMMdd") & ".txt")
         Assert.Contains("disk full", File.ReadAllText(log))
     End Sub
+    <Fact>
+    Public Sub ARecordThatCannotBeStoredIsKeptForARetryAndNotAcknowledged()
+        Using t As New TestTerminal(s.Port)
+            t.Udp.Client.ReceiveTimeout = 2000
+            ' Machine 8's monthly table has no template to be made from.
+            t.Records(8, 0, TestTerminal.Record(66, New Date(2026, 10, 1, 9, 0, 0), 0))
+            Assert.Throws(Of SocketException)(Sub() t.Receive())
+            SyncLock KQNoteList
+                Assert.Equal(1, KQNoteList.Count)
+                KQNoteList.Remove(1)
+            End SyncLock
+        End Using
+        Assert.Equal(-1, ServerFixture.Exec("SELECT nAddr FROM FR_M_McList WHERE MID = 8"))
+    End Sub
+
+    <Fact>
+    Public Sub AnUnansweredCommandTimesOutAndDropsItsQueue()
+        Dim cmd As New SetupMcu.usCmd2Packet With {.Ip = "127.0.0.1", .Port = 1, .Mid = 6, .t = Now.AddSeconds(-400), .SqlStr = "", .NextId = 0}
+        UpClientCmdId("old_6", cmd)
+        cmdNew(6) = 1
+        SetupData.Invoke(New MethodInvoker(Sub() GetType(SetupMcu).GetMethod("RefreshMcuList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(SetupData, Nothing)))
+        Assert.False(ClientCmdIdList.Contains("old_6"))
+        Assert.Equal(0, CInt(cmdNew(6)))
+    End Sub
 End Class
