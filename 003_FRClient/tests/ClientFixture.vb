@@ -15,26 +15,17 @@ Public Class ClientFixture
     Private ReadOnly ui As Threading.Thread
 
     Public Sub New()
-        Root = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(Root, "FR.sln"))
-            Root = Path.GetDirectoryName(Root.TrimEnd("/"c))
-        Loop
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim sqlPort As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Dim db As String = Path.Combine(Path.GetTempPath(), "frc-" & Guid.NewGuid().ToString("N") & ".db")
-        sql = Process.Start(New ProcessStartInfo("dotnet", """" & Path.Combine(Root, "stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll") & """ --port " & sqlPort & " --db " & db) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        sql.StandardOutput.ReadLine()
-        Dim conn As String = "Data Source=127.0.0.1," & sqlPort & ";Initial Catalog=MCU;User ID=sa;Password=sa;"
+        Root = RepoRoot()
+        Dim conn As String = Nothing
+        sql = StartSqlStandIn(conn)
         For Each q As String In Split(File.ReadAllText(Path.Combine(Root, "004_IxriMex/src/mcu.sql")), "GO" & vbCrLf)
-            If q.Trim.Length > 0 Then Exec(conn, q)
+            If q.Trim.Length > 0 Then ExecSql(conn, q)
         Next
-        Exec(conn, "INSERT INTO FR_M_User (UserName, Pwd) VALUES ('admin', '1234')")
-        Exec(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (5, 'SN00000005', 'admin')")
-        Exec(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (9, 'SN00000009', 'other')")
-        Exec(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (5, '111', N'张三')")
-        Exec(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (9, '999', N'外人')")
+        ExecSql(conn, "INSERT INTO FR_M_User (UserName, Pwd) VALUES ('admin', '1234')")
+        ExecSql(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (5, 'SN00000005', 'admin')")
+        ExecSql(conn, "INSERT INTO FR_M_McList (MID, SN, UserName) VALUES (9, 'SN00000009', 'other')")
+        ExecSql(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (5, '111', N'张三')")
+        ExecSql(conn, "INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (9, '999', N'外人')")
         File.Delete(Path.Combine(Application.StartupPath, "Config.ini"))
         RWStr2INI("Server", "DatabaseConnection", conn, True)
         RWStr2INI("Server", "CUserName", "admin:1234", True)
@@ -53,27 +44,9 @@ Public Class ClientFixture
         StartTab = OnForm(Function() Form.TabControl1.SelectedIndex)
     End Sub
 
-    Public Shared Function Exec(conn As String, q As String) As Object
-        Dim cn As New SqlClient.SqlConnection(conn)
-        cn.Open()
-        Try
-            Return New SqlClient.SqlCommand(q, cn).ExecuteScalar()
-        Finally
-            cn.Close()
-        End Try
-    End Function
-
     Public Function Exec(q As String) As Object
-        Return Exec(sqlConnStr, q)
+        Return ExecSql(sqlConnStr, q)
     End Function
-
-    Public Shared Sub WaitFor(cond As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(20)
-        Do Until cond()
-            If Now > until Then Throw New TimeoutException()
-            Threading.Thread.Sleep(100)
-        Loop
-    End Sub
 
     Public Function OnForm(Of T)(f As Func(Of T)) As T
         Return Form.Invoke(f)

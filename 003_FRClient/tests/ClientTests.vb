@@ -22,7 +22,7 @@ Public Class ClientTests
     Private Sub ShowTabZero()
         SelectTab(0)
         c.OnForm(Sub() c.Form.ToolStripButton2.PerformClick())
-        ClientFixture.WaitFor(Function() Cards().Contains("111"))
+        WaitFor(Function() Cards().Contains("111"))
     End Sub
 
     <Fact>
@@ -65,12 +65,12 @@ Public Class ClientTests
     <Fact>
     Public Sub TabsShowTheUsersRowsAndTheHeaderBoxSetsAColumn()
         SelectTab(0)
-        ClientFixture.WaitFor(Function() Cards() = "111")
+        WaitFor(Function() Cards() = "111")
         SelectTab(8)
-        ClientFixture.WaitFor(Function() c.OnForm(Function() Grid(8).Rows.Count > 0))
+        WaitFor(Function() c.OnForm(Function() Grid(8).Rows.Count > 0))
         Assert.Equal({"5"}, c.OnForm(Function() Grid(8).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value.ToString).ToArray()))
         SelectTab(0)
-        ClientFixture.WaitFor(Function() c.OnForm(Function() Grid(0).Controls.ContainsKey("Ck_AutoUp")))
+        WaitFor(Function() c.OnForm(Function() Grid(0).Controls.ContainsKey("Ck_AutoUp")))
         For Each value As Boolean In {True, False}
             c.OnForm(Sub() CType(Grid(0).Controls("Ck_AutoUp"), CheckBox).Checked = value)
             Assert.All(c.OnForm(Function() Grid(0).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("AutoUp").Value).ToArray()), Sub(v) Assert.Equal(value, v))
@@ -99,7 +99,7 @@ Public Class ClientTests
         Assert.Equal(0, c.Exec("SELECT COUNT(*) FROM FR_M_EmpList WHERE Card = '222'"))
         c.Exec("INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (5, '444', N'赵六')")
         c.OnForm(Sub() c.Form.ToolStripButton2.PerformClick())
-        ClientFixture.WaitFor(Function() Cards() = "111,333,444")
+        WaitFor(Function() Cards() = "111,333,444")
         ' 全部删除 takes every row of the tab: the user's rows, not another user's.
         c.OnForm(Sub() c.Form.ToolStripMenuItem1.PerformClick())
         Assert.Equal(0, c.Exec("SELECT COUNT(*) FROM FR_M_EmpList WHERE MID = 5"))

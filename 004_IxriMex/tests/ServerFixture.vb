@@ -12,21 +12,15 @@ Public Class ServerFixture
     Private ReadOnly ui As Threading.Thread
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "FR.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd("/"c))
-        Loop
-        Dim sqlPort As Integer = FreePort()
-        Dim db As String = Path.Combine(Path.GetTempPath(), "ixri-" & Guid.NewGuid().ToString("N") & ".db")
-        sql = Process.Start(New ProcessStartInfo("dotnet", """" & Path.Combine(root, "stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll") & """ --port " & sqlPort & " --db " & db) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        sql.StandardOutput.ReadLine()
+        Dim conn As String = Nothing
+        sql = StartSqlStandIn(conn)
         Port = FreePort()
         ' The program keeps Config.ini, its .sql files and log/ in its start folder, which under
         ' the test host is the host's folder.
         For Each f As String In {"mcu.sql", "FR_M_Note.sql"}
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, f), Path.Combine(Application.StartupPath, f), True)
         Next
-        RWStr2INI("Server", "DatabaseConnection", "Data Source=127.0.0.1," & sqlPort & ";Initial Catalog=MCU;User ID=sa;Password=sa;", True)
+        RWStr2INI("Server", "DatabaseConnection", conn, True)
         RWStr2INI("Server", "ServerPort", Port.ToString, True)
         Assert.True(ExecuteSql("mcu"))
         Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, Del, AutoUp) VALUES (0, N'默认用户', 5, -1, 'SN00000005', 0, 0)")
@@ -52,31 +46,9 @@ Public Class ServerFixture
         Threading.Thread.Sleep(4000)
     End Sub
 
-    Public Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-    End Function
-
     Public Shared Function Exec(q As String) As Object
-        Dim cn As New SqlClient.SqlConnection(sqlConnStr)
-        cn.Open()
-        Try
-            Return New SqlClient.SqlCommand(q, cn).ExecuteScalar()
-        Finally
-            cn.Close()
-        End Try
+        Return ExecSql(sqlConnStr, q)
     End Function
-
-    ''' <summary>Waits until the condition holds, 15 s at most.</summary>
-    Public Shared Sub WaitFor(cond As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(15)
-        Do Until cond()
-            If Now > until Then Throw New TimeoutException()
-            Threading.Thread.Sleep(100)
-        Loop
-    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try

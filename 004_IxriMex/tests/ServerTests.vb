@@ -23,7 +23,7 @@ Public Class ServerTests
     Public Sub HeartbeatBringsAMachineOnlineAndUnknownOnesAreIgnored()
         Using t As New TestTerminal(s.Port), other As New TestTerminal(s.Port)
             t.Heartbeat(6, "SN00000006")
-            ServerFixture.WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
+            WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
             Assert.Equal("127.0.0.1", AllMcuDa(6).SubItems(AllMcuDaType.LVMcuIp).Text)
             Assert.True(OnLineLists.Contains("6"))
             ' A wrong SN and a machine not in the list change nothing.
@@ -51,7 +51,7 @@ Public Class ServerTests
         Assert.Equal(2, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note WHERE MID = 5"))
         Assert.Equal(1, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note WHERE Card = '4000000000' AND Tg = 2 AND DT = '2026-12-01 08:31:00.000'"))
         Assert.Equal(1, ServerFixture.Exec("SELECT nAddr FROM FR_M_McList WHERE MID = 5"))
-        ServerFixture.WaitFor(Function() OnForm(Function() s.Form.DataGridView1.Rows.Count >= 2 AndAlso s.Form.DataGridView1.Rows(0).Cells("卡号").Value.ToString = "4000000000"))
+        WaitFor(Function() OnForm(Function() s.Form.DataGridView1.Rows.Count >= 2 AndAlso s.Form.DataGridView1.Rows(0).Cells("卡号").Value.ToString = "4000000000"))
     End Sub
 
     <Fact>
@@ -82,7 +82,7 @@ Public Class ServerTests
     Public Sub ClientCommandReachesTheTerminalAndItsAnswerTheClient()
         Using t As New TestTerminal(s.Port), client As New TestTerminal(s.Port + 1)
             t.Heartbeat(6, "SN00000006")
-            ServerFixture.WaitFor(Function() AllMcuDa(6).SubItems(AllMcuDaType.LVMcuPort).Text = t.LocalPort.ToString)
+            WaitFor(Function() AllMcuDa(6).SubItems(AllMcuDaType.LVMcuPort).Text = t.LocalPort.ToString)
             Dim cmd As Byte() = FRMcuCMD.SendTextToMcu(6, "hi", 1)
             client.Send(cmd)
             Dim got As Byte() = t.Receive()
@@ -112,7 +112,7 @@ Public Class ServerTests
             ' adjustment, all written; then the queued card.
             Assert.Equal(New Byte() {&H4D, &H4F, &H4F, &H4F, &H4F, &H44, &H42, &H56, &H41, &H45}, codes.ToArray())
         End Using
-        ServerFixture.WaitFor(Function() ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Emp_T") = 0)
+        WaitFor(Function() ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Emp_T") = 0)
         Assert.Equal(False, ServerFixture.Exec("SELECT AutoUp FROM FR_M_Setting WHERE MID = 5") <> 0)
     End Sub
 
@@ -120,7 +120,7 @@ Public Class ServerTests
     Public Sub DoubleClickSendsTheSelfTest()
         Using t As New TestTerminal(s.Port)
             t.Heartbeat(6, "SN00000006")
-            ServerFixture.WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
+            WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = t.LocalPort.ToString))
             s.Form.Invoke(New MethodInvoker(Sub()
                                                 s.Form.ListView1.Items("K_6").Selected = True
                                                 GetType(frmKQ).GetMethod("ListView1_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s.Form, {s.Form.ListView1, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
