@@ -22,10 +22,13 @@ Public Class ServerFixture
         Next
         RWStr2INI("Server", "DatabaseConnection", conn, True)
         RWStr2INI("Server", "ServerPort", Port.ToString, True)
+        ' The personnel list: names by card, the last two columns being the photo files.
+        RWStr2INI("Server", "PersonnelTable", "SELECT Name AS 姓名, Card AS 卡号, '' AS 相片, '' AS 副相片 FROM FR_M_EmpList", True)
         Assert.True(ExecuteSql("mcu"))
         Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, Del, AutoUp) VALUES (0, N'默认用户', 5, -1, 'SN00000005', 0, 0)")
         Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, TableName, Del, AutoUp) VALUES (0, N'默认用户', 6, -1, 'SN00000006', 'FR_M_Note&yyyyMM', 0, 0)")
         Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, TableName, Del, AutoUp) VALUES (0, N'默认用户', 8, -1, 'SN00000008', 'NoTemplate&yyyyMM', 0, 0)")
+        Exec("INSERT INTO FR_M_EmpList (MID, Card, Name) VALUES (5, '123456', N'张三')")
         Exec("INSERT INTO FR_M_Emp_0 (MID, Card, UpType, Da) VALUES (0, '0000123456', 1, N'张三')")
         Exec("INSERT INTO FR_M_Setting (MID, EnrolMode, Reboot, AutoUp) VALUES (5, 8, 0, 1)")
         Exec("INSERT INTO FR_M_Emp_T (MID, Card, UpType, Da, UpDT) VALUES (5, '777', 1, N'李四', GETDATE())")

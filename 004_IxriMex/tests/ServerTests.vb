@@ -52,6 +52,7 @@ Public Class ServerTests
         Assert.Equal(1, ServerFixture.Exec("SELECT COUNT(*) FROM FR_M_Note WHERE Card = '4000000000' AND Tg = 2 AND DT = '2026-12-01 08:31:00.000'"))
         Assert.Equal(1, ServerFixture.Exec("SELECT nAddr FROM FR_M_McList WHERE MID = 5"))
         WaitFor(Function() OnForm(Function() s.Form.DataGridView1.Rows.Count >= 2 AndAlso s.Form.DataGridView1.Rows(0).Cells("卡号").Value.ToString = "4000000000"))
+        Assert.Equal("张三", OnForm(Function() s.Form.DataGridView1.Rows(1).Cells("姓名").Value))
     End Sub
 
     <Fact>
@@ -153,12 +154,21 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub AnUnansweredCommandTimesOutAndDropsItsQueue()
+    Public Sub StaleMachinesGoOfflineAndUnansweredCommandsDropTheirQueue()
+        Using t As New TestTerminal(s.Port)
+            t.Heartbeat(6, "SN00000006")
+            WaitFor(Function() OnLineLists.Contains("6"))
+        End Using
+        ' Its last heartbeat more than 631 s ago.
+        OnLineLists.Remove("6")
+        OnLineLists.Add({CUShort(6), Now.AddSeconds(-700)}, "6", 1)
         Dim cmd As New SetupMcu.usCmd2Packet With {.Ip = "127.0.0.1", .Port = 1, .Mid = 6, .t = Now.AddSeconds(-400), .SqlStr = "", .NextId = 0}
         UpClientCmdId("old_6", cmd)
         cmdNew(6) = 1
         SetupData.Invoke(New MethodInvoker(Sub() GetType(SetupMcu).GetMethod("RefreshMcuList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(SetupData, Nothing)))
         Assert.False(ClientCmdIdList.Contains("old_6"))
         Assert.Equal(0, CInt(cmdNew(6)))
+        Assert.False(OnLineLists.Contains("6"))
+        WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = "0" And s.Form.ListView1.Items("K_6").ForeColor = Color.Red))
     End Sub
 End Class
