@@ -13,7 +13,7 @@ using System.Text;
 
 public static class Device
 {
-    private static int mid = 1, beat = 5, nextAddr;
+    private static int mid = 1, newMid, beat = 5, nextAddr;
     private static string sn = "SN00000001", pwd = "000000";
     private static IPEndPoint server;
     private static readonly HashSet<long> cards = new HashSet<long>();
@@ -215,8 +215,9 @@ public static class Device
                 Say("SN read");
                 return Encoding.ASCII.GetBytes(sn);
             case 0x57:
-                mid = p[4] | p[5] << 8;
-                Say("machine number changed to " + mid);
+                // A new number takes effect when the terminal restarts.
+                newMid = p[4] | p[5] << 8;
+                Say("machine number " + newMid + " after restart");
                 return new byte[0];
             case 0x45:
                 cards.Add(Card(p, 2));
@@ -233,7 +234,9 @@ public static class Device
                 Say("clock set");
                 return new byte[0];
             case 0x52:
-                Say("restarted");
+                if (newMid > 0) mid = newMid;
+                newMid = 0;
+                Say("restarted as machine " + mid);
                 return new byte[0];
             case 0x49:
                 cards.Clear();
