@@ -1,4 +1,4 @@
-''' <summary>What the VB tests share: the SQL Server stand-in and waiting for a condition.</summary>
+''' <summary>What the VB tests share: the SQL Server stand-in, waiting, and answering dialogs.</summary>
 Public Module TestSupport
     ''' <summary>The project's root, the folder that holds FR.sln.</summary>
     Public Function RepoRoot() As String
@@ -44,4 +44,31 @@ Public Module TestSupport
             Threading.Thread.Sleep(100)
         Loop
     End Sub
+    ''' <summary>
+    ''' Runs a user's action on the form's thread and answers the dialog it opens: input boxes get
+    ''' the text given, message boxes Yes or OK. Returns the message box's caption and text.
+    ''' </summary>
+    Public Function Dialog(owner As Form, act As Action, Optional input As String = Nothing) As String
+        owner.BeginInvoke(act)
+        Dim said As String = Nothing
+        WaitFor(Function() owner.Invoke(New Func(Of Boolean)(Function()
+                                       For Each f As Form In Application.OpenForms
+                                           Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           If f Is owner OrElse Not f.Visible OrElse Not (f.Modal Or text IsNot Nothing) Then Continue For
+                                           If text IsNot Nothing Then
+                                               said = f.Text & "|" & text.GetValue(f)
+                                               Dim buttons As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                               f.DialogResult = If(buttons = MessageBoxButtons.YesNo Or buttons = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK)
+                                           Else
+                                               Dim box As TextBox = f.Controls.OfType(Of TextBox).FirstOrDefault()
+                                               If box IsNot Nothing Then box.Text = input
+                                               said = "input"
+                                               If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
+                                           End If
+                                           Return True
+                                       Next
+                                       Return False
+                                   End Function)))
+        Return said
+    End Function
 End Module

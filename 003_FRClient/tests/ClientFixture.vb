@@ -56,32 +56,8 @@ Public Class ClientFixture
         Form.Invoke(a)
     End Sub
 
-    ''' <summary>
-    ''' Runs a user's action on the form's thread and answers the dialog it opens: input boxes get
-    ''' the text given, message boxes Yes or OK. Returns the message box's caption and text.
-    ''' </summary>
     Public Function Dialog(act As Action, Optional input As String = Nothing) As String
-        Form.BeginInvoke(act)
-        Dim said As String = Nothing
-        WaitFor(Function() OnForm(Function()
-                                       For Each f As Form In Application.OpenForms
-                                           If f Is Form OrElse Not f.Visible Then Continue For
-                                           Dim text As Reflection.FieldInfo = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                           If text IsNot Nothing Then
-                                               said = f.Text & "|" & text.GetValue(f)
-                                               Dim buttons As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-                                               f.DialogResult = If(buttons = MessageBoxButtons.YesNo Or buttons = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK)
-                                           Else
-                                               Dim box As TextBox = f.Controls.OfType(Of TextBox).FirstOrDefault()
-                                               If box IsNot Nothing Then box.Text = input
-                                               said = "input"
-                                               If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
-                                           End If
-                                           Return True
-                                       Next
-                                       Return False
-                                   End Function))
-        Return said
+        Return TestSupport.Dialog(Form, act, input)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -624,7 +624,8 @@ L2:     ' 正常完成
         Dim im(0) As Byte
         Dim n As Integer = 0
         ' Photos are saved as <ID>.jpg in the Photo folder under the program directory.
-        Dim FnS As String = Application.StartupPath & "\Photo\"
+        ' Built with the system's separator: Bitmap.Save hands the path to the native library as it is.
+        Dim FnS As String = Path.Combine(Application.StartupPath, "Photo") & Path.DirectorySeparatorChar
         If Directory.Exists(FnS) = False Then System.IO.Directory.CreateDirectory(FnS)
         Do While MyDr.Read
             im = MyDr(1)

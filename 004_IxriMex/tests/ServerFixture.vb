@@ -63,6 +63,7 @@ Public Class ServerFixture
                 File.Delete(Path.Combine(Application.StartupPath, f))
             Next
             Directory.Delete(Path.Combine(Application.StartupPath, "log"), True)
+            Directory.Delete(Path.Combine(Application.StartupPath, "Photo"), True)
         Catch ex As Exception
         End Try
     End Sub

@@ -171,4 +171,20 @@ Public Class ServerTests
         Assert.False(OnLineLists.Contains("6"))
         WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = "0" And s.Form.ListView1.Items("K_6").ForeColor = Color.Red))
     End Sub
+    <Fact>
+    Public Sub PhotosAreExportedFromEmpPictureIntoPhoto()
+        Dim png As New MemoryStream
+        Dim bmp As New Drawing.Bitmap(4, 4)
+        bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
+        Dim cn As New SqlClient.SqlConnection(sqlConnStr)
+        cn.Open()
+        Dim cmd As New SqlClient.SqlCommand("INSERT INTO EmpPicture (EmpID, pic) VALUES ('321', @pic)", cn)
+        cmd.Parameters.AddWithValue("@pic", png.ToArray())
+        cmd.ExecuteNonQuery()
+        cn.Close()
+        ' 重新导入相片 on 参数设置.
+        s.Form.Invoke(New MethodInvoker(Sub() s.Form.TabControl1.SelectedIndex = 2))
+        Assert.Equal("Message|共导出相片 1 张", Dialog(s.Form, Sub() s.Form.Button3.PerformClick()))
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "Photo", "321.jpg")))
+    End Sub
 End Class
