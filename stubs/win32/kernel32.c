@@ -49,28 +49,32 @@ static int read_lines(const char *path, char ***lines)
 /* 1 when the line is the header of section app. */
 static int is_section(const char *line, const char *app)
 {
-    char *t = trim(strcpy(malloc(strlen(line) + 1), line)), *e;
-    int r = 0;
-    if (*t == '[' && (e = strchr(t, ']'))) {
-        *e = 0;
-        r = strcasecmp(trim(t + 1), app) == 0;
-    }
-    free(t);
-    return r;
+    char buf[4096], *t, *e;
+    snprintf(buf, sizeof buf, "%s", line);
+    t = trim(buf);
+    if (*t != '[' || !(e = strchr(t, ']')))
+        return 0;
+    *e = 0;
+    return strcasecmp(trim(t + 1), app) == 0;
 }
 
 /* The value of key when the line is "key=value", else NULL (to be freed). */
 static char *key_value(const char *line, const char *key)
 {
-    const char *eq = strchr(line, '=');
-    char *k, *v = NULL;
-    if (!eq || *trim(strcpy(malloc(strlen(line) + 1), line)) == '[')
+    char buf[4096], *eq;
+    snprintf(buf, sizeof buf, "%s", line);
+    if (*trim(buf) == '[' || !(eq = strchr(buf, '=')))
         return NULL;
-    k = strndup(line, eq - line);
-    if (strcasecmp(trim(k), key) == 0)
-        v = strdup(trim(strcpy(malloc(strlen(eq)), eq + 1)));
-    free(k);
-    return v;
+    *eq = 0;
+    return strcasecmp(trim(buf), key) == 0 ? strdup(trim(eq + 1)) : NULL;
+}
+
+/* 1 when the line holds more than white space. */
+static int has_text(const char *line)
+{
+    while (isspace((unsigned char)*line))
+        line++;
+    return *line != 0;
 }
 
 static int is_header(const char *line)
@@ -117,7 +121,7 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
             if (in)
                 sec = last = i;
         } else if (in) {
-            if (*trim(strcpy(malloc(strlen(lines[i]) + 1), lines[i])))
+            if (has_text(lines[i]))
                 last = i;
             if (key && (v = key_value(lines[i], key))) {
                 at = i;
