@@ -9,16 +9,14 @@ Public Class ClientFixture
 
     Friend Form As Client
     Public StartTab As Integer
-    Public ReadOnly Root As String
     Public ReadOnly Terminal As New FakeTerminal()
     Private ReadOnly sql As Process
     Private ReadOnly ui As Threading.Thread
 
     Public Sub New()
-        Root = RepoRoot()
         Dim conn As String = Nothing
         sql = StartSqlStandIn(conn)
-        For Each q As String In Split(File.ReadAllText(Path.Combine(Root, "004_IxriMex/src/mcu.sql")), "GO" & vbCrLf)
+        For Each q As String In Split(File.ReadAllText(Path.Combine(RepoRoot(), "004_IxriMex/src/mcu.sql")), "GO" & vbCrLf)
             If q.Trim.Length > 0 Then ExecSql(conn, q)
         Next
         ExecSql(conn, "INSERT INTO FR_M_User (UserName, Pwd) VALUES ('admin', '1234')")
