@@ -66,7 +66,8 @@ Module DataManage
             str = str & "***************错误原因***************" & vbCrLf
             str = str & strContent & vbCrLf & vbCrLf & vbCrLf
             My.Computer.FileSystem.WriteAllText(logPath, str, True)
-            MainForm.MessageShow(strContent)
+            ' The form's thread shows the message; the log does not wait for it.
+            MainForm.BeginInvoke(New dl_ReInvoke(AddressOf MainForm.MessageShow), strContent)
         Catch ex As Exception
 
         End Try

@@ -531,6 +531,10 @@ L2:     ' 正常完成
     End Sub
 
     Private Sub frmKQ_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono raises Load again when ShowInTaskbar makes the form's handle anew: the start runs once.
+        Static Loaded As Boolean
+        If Loaded Then Exit Sub
+        Loaded = True
         System.Threading.Thread.CurrentThread.Name = "主线程"
 
         Me.Visible = False
@@ -620,7 +624,7 @@ L2:     ' 正常完成
         If Not OpenMsSqlConn(MyConn) Then Exit Sub
         Dim MyCmd As New SqlClient.SqlCommand(EmpPictureSQL, MyConn)
         Dim MyDr As SqlClient.SqlDataReader = MyCmd.ExecuteReader
-        Dim ms As New IO.MemoryStream
+        Dim ms As IO.MemoryStream
         Dim im(0) As Byte
         Dim n As Integer = 0
         ' Photos are saved as <ID>.jpg in the Photo folder under the program directory.
@@ -629,8 +633,8 @@ L2:     ' 正常完成
         If Directory.Exists(FnS) = False Then System.IO.Directory.CreateDirectory(FnS)
         Do While MyDr.Read
             im = MyDr(1)
-            ms.Write(im, 0, im.Length)
-            ms.Flush()
+            ' Each photo is read from its own row's bytes.
+            ms = New IO.MemoryStream(im)
             Dim nPct As Bitmap = New Bitmap(ms)
             nPct.Save(FnS & MyDr(0) & ".jpg")
             nPct = Nothing

@@ -22,6 +22,8 @@ Public Class ServerFixture
         Next
         RWStr2INI("Server", "DatabaseConnection", conn, True)
         RWStr2INI("Server", "ServerPort", Port.ToString, True)
+        ' 起动后最小化窗口 ticked: the server starts in the tray.
+        RWStr2INI("Server", "CkValList", "1,0,0,1,0", True)
         ' The personnel list: names by card, the last two columns being the photo files.
         RWStr2INI("Server", "PersonnelTable", "SELECT Name AS 姓名, Card AS 卡号, '' AS 相片, '' AS 副相片 FROM FR_M_EmpList", True)
         Assert.True(ExecuteSql("mcu"))
@@ -45,6 +47,8 @@ Public Class ServerFixture
             If Now > until Then Throw New TimeoutException("IxriMex did not start")
             Threading.Thread.Sleep(100)
         Loop
+        ' 打开服务器窗口 from the tray menu shows the window.
+        Form.Invoke(New MethodInvoker(Sub() Form.ToolStripMenuItemServer.PerformClick()))
         ' The first pass of SetupMcu's timer (3 s after start) queues the waiting rows.
         Threading.Thread.Sleep(4000)
     End Sub

@@ -13,6 +13,7 @@ Public Class ServerTests
     <Fact>
     Public Sub StartShowsTheMachineListAndServes()
         Assert.StartsWith("FR设备在线管理 v", s.Form.Text)
+        Assert.True(OnForm(Function() s.Form.Visible And s.Form.Opacity = 1 And s.Form.WindowState = FormWindowState.Normal))
         Assert.True(OnForm(Function() s.Form.ListView1.Items.ContainsKey("K_5") And s.Form.ListView1.Items.ContainsKey("K_6")))
         Assert.Equal("SN00000005", AllMcuDa(5).SubItems(AllMcuDaType.LVMcuSN).Text)
         Assert.Equal(s.Port, CType(Socket1Thread.UdpS1.Client.LocalEndPoint, IPEndPoint).Port)
@@ -133,10 +134,17 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub ErrorsGoToTheDayLog()
-        WriteLog("测试", "disk full")
+    Public Sub ErrorsGoToTheDayLogFromAWorkerAndTheFormAtOnce()
         Dim log As String = Path.Combine(Application.StartupPath, "log", Now.ToString("yyyyMMdd") & ".txt")
-        Assert.Contains("disk full", File.ReadAllText(log))
+        Dim logged = Function(text As String) File.Exists(log) AndAlso File.ReadAllText(log).Contains(text)
+        Dim worker As New Threading.Thread(Sub() WriteLog("测试", "disk full"))
+        worker.Start()
+        WaitFor(Function() logged("disk full"))
+        ' While the worker's message goes to the form, the form's thread logs too.
+        s.Form.BeginInvoke(New MethodInvoker(Sub() WriteLog("测试", "no database")))
+        WaitFor(Function() logged("no database"))
+        Assert.True(worker.Join(10000))
+        Assert.Equal("no database", OnForm(Function() s.Form.msgLabel.Text))
     End Sub
     <Fact>
     Public Sub ARecordThatCannotBeStoredIsKeptForARetryAndNotAcknowledged()
@@ -173,18 +181,26 @@ Public Class ServerTests
     End Sub
     <Fact>
     Public Sub PhotosAreExportedFromEmpPictureIntoPhoto()
-        Dim png As New MemoryStream
-        Dim bmp As New Drawing.Bitmap(4, 4)
-        bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
         Dim cn As New SqlClient.SqlConnection(sqlConnStr)
         cn.Open()
-        Dim cmd As New SqlClient.SqlCommand("INSERT INTO EmpPicture (EmpID, pic) VALUES ('321', @pic)", cn)
-        cmd.Parameters.AddWithValue("@pic", png.ToArray())
-        cmd.ExecuteNonQuery()
+        ' Two pictures, 4 and 6 pixels wide.
+        For Each w As Integer In {4, 6}
+            Dim png As New MemoryStream
+            Dim bmp As New Drawing.Bitmap(w, 4)
+            bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
+            Dim cmd As New SqlClient.SqlCommand("INSERT INTO EmpPicture (EmpID, pic) VALUES (@id, @pic)", cn)
+            cmd.Parameters.AddWithValue("@id", "32" & w)
+            cmd.Parameters.AddWithValue("@pic", png.ToArray())
+            cmd.ExecuteNonQuery()
+        Next
         cn.Close()
         ' 重新导入相片 on 参数设置.
         s.Form.Invoke(New MethodInvoker(Sub() s.Form.TabControl1.SelectedIndex = 2))
-        Assert.Equal("Message|共导出相片 1 张", Dialog(s.Form, Sub() s.Form.Button3.PerformClick()))
-        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "Photo", "321.jpg")))
+        Assert.Equal("Message|共导出相片 2 张", Dialog(s.Form, Sub() s.Form.Button3.PerformClick()))
+        For Each w As Integer In {4, 6}
+            Using photo As New Drawing.Bitmap(Path.Combine(Application.StartupPath, "Photo", "32" & w & ".jpg"))
+                Assert.Equal(w, photo.Width)
+            End Using
+        Next
     End Sub
 End Class
