@@ -587,7 +587,8 @@ Partial Friend Class Client
         If ComboBox4.Enabled = False Then
             ComboBox4.Tag = ComboBox4.Text
             ComboBox4.Text = "0.0.0.0"
-        ElseIf ComboBox4.Tag IsNot Nothing Then
+        ElseIf Len(ComboBox4.Tag) > 5 Then
+            ' Only a Tag that holds an address is put back.
             ComboBox4.Text = ComboBox4.Tag
         End If
     End Sub

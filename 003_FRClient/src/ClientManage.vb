@@ -35,11 +35,13 @@ Module ClientManage
     End Function
 
     ' The program a process runs: under Mono every program's process is mono, so its command line
-    ' tells them apart.
+    ' tells them apart: mono runs the first of its arguments that is not one of its options.
     Private Function ProgramOf(ByVal p As Process) As String
         Try
             If Environment.OSVersion.Platform = PlatformID.Unix Then
-                Return IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(Chr(0), " ")
+                Dim args() As String = IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(Chr(0))
+                If Not IO.Path.GetFileName(args(0)).StartsWith("mono") Then Return args(0)
+                Return args.Skip(1).First(Function(a) Not a.StartsWith("-"))
             End If
             Return p.MainModule.FileName
         Catch ex As Exception
@@ -54,7 +56,7 @@ Module ClientManage
         ' Mono names its own process after the program and the others mono-sgen, so every process
         ' is looked at.
         For Each p As Process In Process.GetProcesses()
-            If p.Id <> current.Id AndAlso ProgramOf(p).Contains(exe) Then Return p
+            If p.Id <> current.Id AndAlso IO.Path.GetFileName(ProgramOf(p)) = exe Then Return p
         Next
         Return Nothing
     End Function

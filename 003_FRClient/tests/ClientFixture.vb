@@ -1,8 +1,8 @@
 ''' <summary>
 ''' FRClient as it runs: the SQL Server stand-in on a free port with the tables of mcu.sql, user
 ''' admin (machines 5 and 6 are admin's, 9 another user's), Config.ini in the program's start
-''' folder, a terminal on the UDP address of serial port COM1 (SELNERA_COM1), and the Client form
-''' on its own UI thread.
+''' folder (GPRS机器 unticked, 本机IP 192.168.1.9), a terminal on the UDP address of serial port
+''' COM1 (SELNERA_COM1), and the Client form on its own UI thread.
 ''' </summary>
 Public Class ClientFixture
     Implements IDisposable
@@ -27,7 +27,7 @@ Public Class ClientFixture
         File.Delete(Path.Combine(Application.StartupPath, "Config.ini"))
         RWStr2INI("Server", "DatabaseConnection", conn, True)
         RWStr2INI("Server", "CUserName", "admin:1234", True)
-        RWStr2INI("Temp", "userda1", "7,1,9600,0.0.0.0,000000,0.0.0.0,8788,0.0.0.0,True", True)
+        RWStr2INI("Temp", "userda1", "7,1,9600,192.168.1.9,000000,0.0.0.0,8788,0.0.0.0,False", True)
         Environment.SetEnvironmentVariable("SELNERA_COM1", "127.0.0.1:" & Terminal.Port)
         ui = New Threading.Thread(Sub()
                                       Form = New Client

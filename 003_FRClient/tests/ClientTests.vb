@@ -31,6 +31,7 @@ Public Class ClientTests
         Assert.Equal("admin", c.OnForm(Function() c.Form.TextBox1.Text))
         Assert.Equal(Color.White, c.OnForm(Function() c.Form.TextBox1.BackColor))
         Assert.Equal("7", c.OnForm(Function() c.Form.ComboBox1.Text))
+        Assert.Equal("192.168.1.9", c.OnForm(Function() c.Form.ComboBox4.Text))
         Assert.Equal(ConnectionState.Open, cnn.State)
     End Sub
 
@@ -49,6 +50,8 @@ Public Class ClientTests
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FRClient.exe")
         Dim ini As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config.ini")
         RWStr2INI("Server", "CUserName", "admin:1234", True, ini)
+        ' A process whose command line only names FRClient.exe is no FRClient.
+        Dim viewer As Process = Process.Start("tail", "-f """ & exe & ".config""")
         Dim first As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
         Try
             Threading.Thread.Sleep(6000)
@@ -59,6 +62,7 @@ Public Class ClientTests
             Assert.Equal("admin:1234", RWStr2INI("Server", "CUserName", "", False, ini))
         Finally
             first.Kill()
+            viewer.Kill()
         End Try
     End Sub
 
