@@ -182,11 +182,15 @@ namespace AlveRel
                                 this.m_aEventSinkHelpers.RemoveAt(index);
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 // Count was read before RemoveAt, so count <= 1 means the list is
-                                // now empty. Releasing the connection point and nulling both
-                                // fields lets the next add_ call run Init again.
+                                // now empty. Releasing the connection point (when it is a COM
+                                // object) and nulling both fields lets the next add_ call run Init
+                                // again.
                                 if (count <= 1)
                                 {
-                                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    if (Marshal.IsComObject(this.m_ConnectionPoint))
+                                    {
+                                        Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    }
                                     this.m_ConnectionPoint = null;
                                     this.m_aEventSinkHelpers = null;
                                     return;
@@ -222,7 +226,10 @@ namespace AlveRel
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if (count <= 1)
                                 {
-                                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    if (Marshal.IsComObject(this.m_ConnectionPoint))
+                                    {
+                                        Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    }
                                     this.m_ConnectionPoint = null;
                                     this.m_aEventSinkHelpers = null;
                                     return;
@@ -256,7 +263,10 @@ namespace AlveRel
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if (count <= 1)
                                 {
-                                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    if (Marshal.IsComObject(this.m_ConnectionPoint))
+                                    {
+                                        Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                                    }
                                     this.m_ConnectionPoint = null;
                                     this.m_aEventSinkHelpers = null;
                                     return;

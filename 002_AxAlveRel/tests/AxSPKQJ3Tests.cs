@@ -74,6 +74,26 @@ public class AxSPKQJ3Tests
     }
 
     [Fact]
+    public void TheControlsLastEventHandlerCanBeRemovedAndOneAddedAgain()
+    {
+        using (var silent = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
+        {
+            var kqj = new SELNERA();
+            kqj.RemoteHost = "127.0.0.1";
+            kqj.RemotePort = ((IPEndPoint)silent.Client.LocalEndPoint).Port;
+            kqj.InputDelay = 200;
+            var acks = new System.Collections.Generic.List<int>();
+            __SELNERA_SendACKEventEventHandler removed = (id, err) => acks.Add(1);
+            kqj.SendACKEvent += removed;
+            kqj.SendACKEvent -= removed;
+            kqj.SendACKEvent += (id, err) => acks.Add(err);
+
+            Assert.False(kqj.S_RESET(7));
+            Assert.Equal(new[] { -2 }, acks);
+        }
+    }
+
+    [Fact]
     public void ShortOverloadThroughReflectionBuildsTheFrame()
     {
         var ax = Created();

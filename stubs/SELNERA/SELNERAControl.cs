@@ -12,9 +12,11 @@
 //   60 DoorHolidayGroup, 61 DoorTimeGroup, 62 DoorZoneGroup, 63 DoorGGroup.
 // The read/write commands (4D 42 56 41 60-63) start their payload with 0 for a read, 1 for a write.
 // SendUserCode("#00-00-1") switches to building only: frames are kept for InceptAnnal(McAnswer),
-// nothing is sent. Otherwise the frame goes by UDP to RemoteHost:RemotePort, or, without a
-// RemoteHost, to serial port COMn, which here is the UDP address "host:port" in the environment
-// variable SELNERA_COMn; the answer is an F6 frame (FRMcuCMD.InputReply) with the same code, MID
+// nothing is sent. Otherwise the frame goes by UDP to where the last of RemoteHost and CommPort set
+// points: RemoteHost:RemotePort, or serial port COMn (also without a RemoteHost), which here is
+// the UDP address "host:port" in the environment variable SELNERA_COMn. RemoteHost takes a text
+// such as frmKQ's IP box holds ("host:port,password,..."): the host before ':' or ',', the port
+// after ':' as RemotePort. The answer is an F6 frame (FRMcuCMD.InputReply) with the same code, MID
 // and sequence id, awaited InputDelay ms (1000 when 0).
 namespace AlveRel
 {
@@ -39,6 +41,9 @@ namespace AlveRel
         private byte nextSeq = 0xD0;
         private int? seqOnce;
         private int sendDaId;
+        private string remoteHost = "";
+        private short commPort = 1;
+        private bool toSerial = true;
 
         public int InputDelay { get; set; }
         public bool CancelWork { get; set; }
@@ -57,10 +62,28 @@ namespace AlveRel
         public LanguageType Language { get; set; }
         public ConnectType ConnectMode { get; set; }
         public string ConnectPwd { get; set; } = "000000";
-        public string RemoteHost { get; set; } = "";
+        public string RemoteHost
+        {
+            get { return this.remoteHost; }
+            set
+            {
+                string[] hp = (value ?? "").Split(',')[0].Split(':');
+                int port;
+                if (hp.Length > 1 && int.TryParse(hp[1], out port))
+                {
+                    this.RemotePort = port;
+                }
+                this.remoteHost = hp[0];
+                this.toSerial = false;
+            }
+        }
         public int RemotePort { get; set; } = 8788;
         public bool PortOpen { get; set; }
-        public short CommPort { get; set; } = 1;
+        public short CommPort
+        {
+            get { return this.commPort; }
+            set { this.commPort = value; this.toSerial = true; }
+        }
         public string CommSettings { get; set; } = "115200,n,8,1";
         public bool OnlineKQ { get; set; }
 
@@ -382,7 +405,7 @@ namespace AlveRel
         {
             string addr = this.RemoteHost;
             int port = this.RemotePort;
-            if (string.IsNullOrEmpty(addr))
+            if (this.toSerial || string.IsNullOrEmpty(addr))
             {
                 // A serial port here is a UDP address named by the environment.
                 string[] hp = (Environment.GetEnvironmentVariable("SELNERA_COM" + this.CommPort) ?? "").Split(':');
