@@ -4,6 +4,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# Mono's X input method crashes now and then when forms run on several threads, as IxriMex's do.
+export MONO_WINFORMS_XIM_STYLE=disabled
 mkdir -p stubs/win32/bin
 gcc -shared -fPIC -O2 -o stubs/win32/bin/libkernel32.so stubs/win32/kernel32.c
 gcc -shared -fPIC -O2 -o stubs/win32/bin/libuser32.so stubs/win32/user32.c

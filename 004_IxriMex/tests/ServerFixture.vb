@@ -43,7 +43,9 @@ Public Class ServerFixture
         ui.SetApartmentState(Threading.ApartmentState.STA)
         ui.Start()
         Dim until As Date = Now.AddSeconds(30)
-        Do Until Form IsNot Nothing AndAlso Form.IsHandleCreated AndAlso SetupData IsNot Nothing AndAlso SetupData.IsHandleCreated AndAlso DataThread IsNot Nothing AndAlso DataThread.IsHandleCreated AndAlso Socket1Thread.UdpS1 IsNot Nothing AndAlso Socket2Thread.UdpS2 IsNot Nothing
+        ' Under Mono, Invoke runs on the calling thread until the form's first handle, and with it
+        ' frmKQ_Load, is done; InvokeRequired then turns true.
+        Do Until Form IsNot Nothing AndAlso Form.InvokeRequired AndAlso SetupData IsNot Nothing AndAlso SetupData.IsHandleCreated AndAlso DataThread IsNot Nothing AndAlso DataThread.IsHandleCreated AndAlso Socket1Thread.UdpS1 IsNot Nothing AndAlso Socket2Thread.UdpS2 IsNot Nothing
             If Now > until Then Throw New TimeoutException("IxriMex did not start")
             Threading.Thread.Sleep(100)
         Loop
