@@ -521,13 +521,15 @@ L2:     ' 正常完成
     Private Sub frmKQ_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         On Error Resume Next
         ' What the form leaves undone until it closes: the tab and column widths are kept, the two
-        ' worker forms are closed on their own threads, and the sockets are closed.
+        ' worker forms are closed on their own threads, the sockets are closed, and the tray icon,
+        ' which Mono's NotifyIcon does not add to components, is disposed.
         DataManage.RWStr2INI("Server", "TabSelect", TabControl1.SelectedIndex.ToString, True, "")
         SetTableWidth(True)
         If SetupData IsNot Nothing Then SetupData.BeginInvoke(New dl_Invoke(AddressOf SetupData.CloseForm))
         If DataThread IsNot Nothing Then DataThread.BeginInvoke(New dl_Invoke(AddressOf Close_DataTh))
         Socket1Thread.UdpS1.Close()
         Socket2Thread.UdpS2.Close()
+        SevNotify.Dispose()
     End Sub
 
     Private Sub frmKQ_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
