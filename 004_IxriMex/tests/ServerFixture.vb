@@ -34,18 +34,21 @@ Public Class ServerFixture
         Exec("INSERT INTO FR_M_Emp_0 (MID, Card, UpType, Da) VALUES (0, '0000123456', 1, N'张三')")
         Exec("INSERT INTO FR_M_Setting (MID, EnrolMode, Reboot, AutoUp) VALUES (5, 8, 0, 1)")
         Exec("INSERT INTO FR_M_Emp_T (MID, Card, UpType, Da, UpDT) VALUES (5, '777', 1, N'李四', GETDATE())")
+        Dim shown As New Threading.ManualResetEvent(False)
         ui = New Threading.Thread(Sub()
                                            Form = New frmKQ
                                            DataManage.MainForm = Form
+                                           ' Under Mono the form's handle is made anew within and
+                                           ' after frmKQ_Load; Shown comes when the last is there.
+                                           AddHandler Form.Shown, Sub() shown.Set()
                                            Application.Run(Form)
                                        End Sub)
         ui.IsBackground = True
         ui.SetApartmentState(Threading.ApartmentState.STA)
         ui.Start()
+        If Not shown.WaitOne(30000) Then Throw New TimeoutException("IxriMex did not start")
         Dim until As Date = Now.AddSeconds(30)
-        ' Under Mono, Invoke runs on the calling thread until the form's first handle, and with it
-        ' frmKQ_Load, is done; InvokeRequired then turns true.
-        Do Until Form IsNot Nothing AndAlso Form.InvokeRequired AndAlso SetupData IsNot Nothing AndAlso SetupData.IsHandleCreated AndAlso DataThread IsNot Nothing AndAlso DataThread.IsHandleCreated AndAlso Socket1Thread.UdpS1 IsNot Nothing AndAlso Socket2Thread.UdpS2 IsNot Nothing
+        Do Until SetupData IsNot Nothing AndAlso SetupData.IsHandleCreated AndAlso DataThread IsNot Nothing AndAlso DataThread.IsHandleCreated AndAlso Socket1Thread.UdpS1 IsNot Nothing AndAlso Socket2Thread.UdpS2 IsNot Nothing
             If Now > until Then Throw New TimeoutException("IxriMex did not start")
             Threading.Thread.Sleep(100)
         Loop
