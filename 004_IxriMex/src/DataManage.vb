@@ -121,7 +121,7 @@ Module DataManage
             cmd.Parameters.AddWithValue("@Location", e(1) & "")
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            WriteLog("保存地理位置", ex.Message)
         End Try
     End Sub
     Public Enum AllMcuDaType
@@ -430,7 +430,7 @@ Module DataManage
             Try
                 ' Removing first and adding after the last entry moves a refreshed device to the
                 ' end, so the oldest refresh sits first.
-                OnLineLists.Add({McuId, Now}, McuId.ToString, , OnLineLists.Count)
+                OnLineLists.Add({McuId, Now}, McuId.ToString)
             Catch ex As Exception
                 WriteLog("刷新机器在线时间(" & McuId.ToString & ")", ex.Message)
             End Try

@@ -163,7 +163,7 @@ Module FRMcuCMD
         If SpMid > 0 Then myname = Hex(SpMid).PadLeft(2, "0") & IIf(SpMid < 32, "", "09") & myname
         ' CardID must parse as a number. It is sent as 4 bytes, high byte first.
         str = Hex(CLng(CardID)).PadLeft(8, "0")
-        str = str & Hex(DoorGroupA Mod 16) & Hex(DoorGroupB Mod 16) & Hex(DoorGroupB Mod 16).PadLeft(2, "0")
+        str = str & Hex(DoorGroupA Mod 16) & Hex(DoorGroupB Mod 16) & Hex(InfoGroup Mod 256).PadLeft(2, "0")
         strs = "FEFE10" & Hex(McuId Mod 256).PadLeft(2, "0") & "0000184580" & Hex(dtid).PadLeft(2, "0") & str & myname & "0000"
         Return FormatSendData(strs)
     End Function

@@ -33,7 +33,7 @@ Partial Class SetupMcu
         ' on a duplicate key, so callers must check cmdNew first.
         cmdNew(McuId) = 1
         ' Appending at the end keeps CmdLists oldest-first, which RefreshMcuList depends on.
-        CmdLists.Add(New Object() {cmd, Now, McuId}, McuId.ToString, , CmdLists.Count)
+        CmdLists.Add(New Object() {cmd, Now, McuId}, McuId.ToString)
     End Sub
     Private Sub RefreshMcuList()
         Try
@@ -78,21 +78,26 @@ Partial Class SetupMcu
         da.Fill(dt)
         Try
             For Each dr As DataRow In dt.Rows
-                If dr("Del") Then
-                    delMcuList(dr("MID"))
-                    If dr("SN").ToString.Length < 5 Then
-                        AllMcuDa(dr("MID")) = Nothing
-                        Dim cmd As New SqlClient.SqlCommand("DELETE FROM FR_M_McList WHERE [MID] = " & dr("MID").ToString, cn1)
-                        cmd.ExecuteNonQuery()
+                ' A row that fails is logged and skipped; the rows after it are still taken.
+                Try
+                    If dr("Del") Then
+                        delMcuList(dr("MID"))
+                        If dr("SN").ToString.Length < 5 Then
+                            AllMcuDa(dr("MID")) = Nothing
+                            Dim cmd As New SqlClient.SqlCommand("DELETE FROM FR_M_McList WHERE [MID] = " & dr("MID").ToString, cn1)
+                            cmd.ExecuteNonQuery()
+                        Else
+                            Dim cmd As New SqlClient.SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = " & dr("MID").ToString, cn1)
+                            cmd.ExecuteNonQuery()
+                        End If
                     Else
+                        UpdateMcuList(dr("GName").ToString(), dr("MID"), "", 0, dr("nAddr"), dr("SN").ToString(), dr("Place").ToString(), dr("TableName").ToString(), CInt(dr("GId").ToString))
                         Dim cmd As New SqlClient.SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = " & dr("MID").ToString, cn1)
                         cmd.ExecuteNonQuery()
                     End If
-                Else
-                    UpdateMcuList(dr("GName").ToString(), dr("MID"), "", 0, dr("nAddr"), dr("SN").ToString(), dr("Place").ToString(), dr("TableName").ToString(), CInt(dr("GId").ToString))
-                    Dim cmd As New SqlClient.SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = " & dr("MID").ToString, cn1)
-                    cmd.ExecuteNonQuery()
-                End If
+                Catch ex As Exception
+                    WriteLog("机器列表更", ex.Message)
+                End Try
             Next
             dt.Clear()
             dt.Dispose()

@@ -41,6 +41,8 @@ Partial Module Socket1Thread
             End While
             UdpS1.Close()
         Catch ex As Exception
+            ' A socket closed on purpose (restart, exit) has no Client left, and is not logged.
+            If UdpS1 Is Nothing OrElse Not IsNothing(UdpS1.Client) Then WriteLog("接收机器数据线程", ex.Message)
         End Try
     End Sub
 End Module

@@ -9,7 +9,9 @@ Module Socket2Thread
                 If cmd Is Nothing Then
                     ClientCmdIdList.Remove(cmd_key)
                 Else
-                    ClientCmdIdList.Add(cmd, cmd_key, , ClientCmdIdList.Count)
+                    ' Appended at the end; a repeated key takes the newest sender's address.
+                    If ClientCmdIdList.Contains(cmd_key) Then ClientCmdIdList.Remove(cmd_key)
+                    ClientCmdIdList.Add(cmd, cmd_key)
                 End If
 
             Catch ex As Exception

@@ -401,7 +401,7 @@ L2:     ' 正常完成
 
             If Pert.Length < 2 Then
                 If isCALVONIA() Then
-                    Pert = "SELECT DeptName AS 部门, [ID] AS 编号, [Name] AS 姓名, Card AS 卡号, Post AS 职务 FROM Employee INNER JOIN Depart ON Employee.DeptID = Depart.DeptId WHERE Card IS NOT NULL"
+                    Pert = "SELECT DeptName AS 部门, [ID] AS 编号, [Name] AS 姓名, Card AS 卡号, Post AS 职务, '' AS 相片, '' AS 副相片 FROM Employee INNER JOIN Depart ON Employee.DeptID = Depart.DeptId WHERE Card IS NOT NULL"
                     DataManage.RWStr2INI("Server", "PersonnelTable", Pert, True, "")
                 Else
                     Pert = "SELECT '' AS 部门, 0 AS 编号, '' AS 姓名, '' AS 卡号, '' AS 职务 WHERE 1=0"
@@ -582,7 +582,8 @@ L2:     ' 正常完成
     End Sub
 
     Private Sub PortTextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PortTextBox1.TextChanged
-        PortTextBox2.Text = CType(PortTextBox1.Text, Integer) + 1
+        ' Text that is not a number leaves the second port as it is.
+        If IsNumeric(PortTextBox1.Text) Then PortTextBox2.Text = CType(PortTextBox1.Text, Integer) + 1
     End Sub
     Private Sub TempMid_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TempMid.TextChanged
         Try
@@ -639,6 +640,7 @@ L2:     ' 正常完成
             ms = New IO.MemoryStream(im)
             Dim nPct As Bitmap = New Bitmap(ms)
             nPct.Save(FnS & MyDr(0) & ".jpg")
+            nPct.Dispose()
             nPct = Nothing
             n += 1
         Loop
@@ -773,7 +775,7 @@ L0:
             If sTemp.Length > 6 Then
                 If ComboBoxM4.Text <> sTemp Then ComboBoxM4.Text = sTemp
                 Temps = Split(sTemp, ",")
-                If Temps.Length >= 3 Then
+                If Temps.Length >= 4 Then
                     If IsNumeric(Temps(3)) Then
                         If Temps(3) >= 0 And Temps(3) <= 3 Then AxSELNERA.ConnectMode = Int(Temps(3))
                     End If
@@ -798,7 +800,8 @@ L0:
         Else
             AxSELNERA.InputDelay = 0
         End If
-        AxSELNERA.ConnectMode = 0
+        ' A serial port connects in mode 0; over IP the mode taken above stands.
+        If ComboBoxM2.SelectedIndex > 0 Then AxSELNERA.ConnectMode = 0
         ComboBoxM2.Tag = AxSELNERA.CommPort
     End Sub
     Private Sub ComboBoxM3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxM3.SelectedIndexChanged
@@ -872,7 +875,8 @@ L0:
         If AxSELNERA.ConnectMode <> 0 And AxSELNERA.ConnectMode <> 1 Then
             If MessageBox.Show("服务器模式不允许更改服务器参数" & vbCrLf & "注意:更改服务器参后机器可能再也无法连接!" & vbCrLf & "是否继续要更改???", "Message", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> MsgBoxResult.Yes Then Exit Sub
             Dim InpS As String = InputBox("请输入密码" & vbCrLf & "注意:更改服务器参后机器可能再也无法连接!", "输入")
-            If InpS <> "88888888" Then Exit Sub
+            ' The password is the setting HostSetupPwd; without it nothing is accepted.
+            If InpS = "" Or InpS <> DataManage.RWStr2INI("Server", "HostSetupPwd") Then Exit Sub
         End If
         Try
             Dim sUip As String = ComboBoxM5.Text
@@ -902,8 +906,8 @@ L0:
             Dim msn As String = ""
             msn = AxSELNERA.MCU_SN(Int(ComboBoxM1.Text), "0")
             ' Only a 10-character serial number is accepted. Anything else ends enrolment
-            ' silently.
-            If Len(msn) <> 10 Then Exit Sub
+            ' silently, closing the connection below.
+            If Len(msn) <> 10 Then Exit Try
             ' SN DESC puts a row whose SN already matches before the rows with no listing (NULL),
             ' so a re-enrolled machine finds its old MID first. Otherwise the lowest free MID is
             ' taken.

@@ -9,7 +9,10 @@ Module weixin
         Dim myHttpWebRequest As System.Net.HttpWebRequest = System.Net.WebRequest.Create(url)
         myHttpWebRequest.Method = "GET"
         Dim myResponse As New IO.StreamReader(myHttpWebRequest.GetResponse().GetResponseStream(), System.Text.Encoding.UTF8)
-        Return myResponse.ReadToEnd()
+        Dim retString As String = myResponse.ReadToEnd()
+        ' Closing the reader closes the response and frees its connection.
+        myResponse.Close()
+        Return retString
     End Function
     Private Function HttpPostData(ByVal url As String, ByVal data As String) As String
         Dim encoding As System.Text.Encoding = System.Text.Encoding.UTF8
@@ -30,6 +33,8 @@ Module weixin
             Dim myResponseStream As IO.Stream = myResponse.GetResponseStream()
             Dim myStreamReader As New IO.StreamReader(myResponseStream, encoding)
             Dim retString As String = myStreamReader.ReadToEnd()
+            myStreamReader.Close()
+            myResponse.Close()
 
             Return retString
         Catch e As Exception
@@ -53,12 +58,14 @@ Module weixin
         End Try
 
 
-        Dim appid = "<APP_ID>"
-        Dim secret = "<APP_SECRET>"
+        ' The application's id and secret are settings, not part of the program.
+        Dim appid = RWStr2INI("WeiXin", "AppId")
+        Dim secret = RWStr2INI("WeiXin", "AppSecret")
         Dim url = "https://api.weixin.qq.com/cgi-bin/token?grant_type=client_credential&appid=" + appid + "&secret=" + secret
         Dim res = HttpGetData(url)
         Dim obj As JObject = JsonConvert.DeserializeObject(res)
-        accesstoken = obj("access_token").ToString()
+        ' An error reply has no access_token: no token then.
+        accesstoken = obj("access_token")?.ToString()
         If Not accesstoken = "" Then
             token = accesstoken
             token_time = Now
@@ -83,6 +90,8 @@ Module weixin
         Dim url1 = "https://api.weixin.qq.com/cgi-bin/message/template/send?access_token=" + tok
         Dim respContent = HttpPostData(url1, strMesg)
         Dim jsonObj As JObject = JsonConvert.DeserializeObject(respContent)
+        ' A failed post returns no text, so nothing was sent.
+        If jsonObj Is Nothing Then Return False
         Dim errCode = jsonObj("errcode").ToString()
         If errCode = 0 Then Return True Else Return False
     End Function
@@ -115,10 +124,11 @@ Module weixin
 
         End Try
 
-        Dim server = "db.example"
-        Dim userid = "exampledb"
-        Dim pwd = "<DB_PASSWORD>"
-        Dim catalog = "exampledb"
+        ' The database's address and login are settings, not part of the program.
+        Dim server = RWStr2INI("MySql", "Server")
+        Dim userid = RWStr2INI("MySql", "UserId")
+        Dim pwd = RWStr2INI("MySql", "Password")
+        Dim catalog = RWStr2INI("MySql", "Database")
         Dim constr = "DRIVER={MySQL ODBC 5.1 Driver};SERVER=" + server + ";DATABASE=" + catalog + ";UID=" + userid + ";PWD=" + pwd + ";OPTION=3;stmt=SET NAMES UTF8"
         mysqlcn = constr
 

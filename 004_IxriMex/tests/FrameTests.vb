@@ -22,6 +22,12 @@ Public Class FrameTests
     End Sub
 
     <Fact>
+    Public Sub CardEnrolmentCarriesTheDoorGroupsAndTheInfoGroup()
+        Dim f As Byte() = FRMcuCMD.CardEnrolToMcu(5, "123456", "", 1, 2, 3)
+        Assert.Equal(New Byte() {0, 1, &HE2, &H40, &H12, 3}, f.Skip(16).Take(6).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub RWStr2INIReadsAndWritesThroughKernel32()
         Dim ini As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ini")
         ' Reading with a default seeds the file; a write changes only its key.

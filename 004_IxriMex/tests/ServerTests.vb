@@ -95,7 +95,25 @@ Public Class ServerTests
             ' A machine that is not online is answered by the server with error 8.
             client.Send(FRMcuCMD.SendTextToMcu(9, "hi", 1))
             Assert.Equal(8, client.Receive()(2))
+            ' The same command from another client while the first waits: the answer goes to the newer.
+            Using other As New TestTerminal(s.Port + 1)
+                client.Send(cmd)
+                t.Receive()
+                other.Send(cmd)
+                t.Answer(t.Receive(), 0)
+                Assert.Equal(FRMcuCMD.MakeCmdId(cmd, "", 0, False), FRMcuCMD.MakeCmdId(other.Receive(), "", 0, True))
+            End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMachineRowThatFailsHoldsUpNoRowAfterIt()
+        ' Machine numbers end at 32767: the first row fails, the second is still listed.
+        ServerFixture.Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, Del, AutoUp) VALUES (0, N'默认用户', 40000, -1, 'SN00040000', 0, 1)")
+        ServerFixture.Exec("INSERT INTO FR_M_McList (GId, GName, MID, nAddr, SN, Del, AutoUp) VALUES (0, N'默认用户', 12, -1, 'SN00000012', 0, 1)")
+        SetupData.Invoke(New MethodInvoker(Sub() GetType(SetupMcu).GetMethod("ReadDataUpdate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(SetupData, {CUShort(0)})))
+        WaitFor(Function() OnForm(Function() s.Form.ListView1.Items.ContainsKey("K_12")))
+        Assert.Equal(False, ServerFixture.Exec("SELECT AutoUp FROM FR_M_McList WHERE MID = 12") <> 0)
     End Sub
 
     <Fact>
@@ -179,6 +197,59 @@ Public Class ServerTests
         Assert.False(OnLineLists.Contains("6"))
         WaitFor(Function() OnForm(Function() s.Form.ListView1.Items("K_6").SubItems(3).Text = "0" And s.Form.ListView1.Items("K_6").ForeColor = Color.Red))
     End Sub
+    <Fact>
+    Public Sub PortBoxTakesANumberAndLeavesOtherTextAlone()
+        s.Form.Invoke(New MethodInvoker(Sub() s.Form.PortTextBox1.Text = "9000"))
+        Assert.Equal("9001", OnForm(Function() s.Form.PortTextBox2.Text))
+        For Each text As String In {"", "90x"}
+            s.Form.Invoke(New MethodInvoker(Sub() s.Form.PortTextBox1.Text = text))
+            Assert.Equal("9001", OnForm(Function() s.Form.PortTextBox2.Text))
+        Next
+        s.Form.Invoke(New MethodInvoker(Sub() s.Form.PortTextBox1.Text = s.Port.ToString))
+    End Sub
+
+    <Fact>
+    Public Sub IpConnectionTakesItsModeAndServerModeAsksForThePassword()
+        Using t As New TestTerminal(s.Port)
+            ' The terminal answers each command of the control (IPUp 50, HostSetup 48) where it came from.
+            Dim answer = Sub(code As Byte)
+                             Dim from As New IPEndPoint(IPAddress.Any, 0)
+                             Dim f As Byte() = t.Udp.Receive(from)
+                             Assert.Equal(code, f(13))
+                             Dim r As Byte() = FRMcuCMD.InputReply(f, New Byte() {}, 0)
+                             t.Udp.Send(r, r.Length, from)
+                         End Sub
+            ' 连接方式 IP with the IP地址 box's "host:port,password,机号[,连接模式]".
+            Dim chooseIp = Sub(text As String) s.Form.Invoke(New MethodInvoker(Sub()
+                                                                                    s.Form.ComboBoxM4.Text = text
+                                                                                    s.Form.ComboBoxM2.SelectedIndex = -1
+                                                                                    s.Form.ComboBoxM2.SelectedIndex = 0
+                                                                                End Sub))
+            Dim host As String = "127.0.0.1:" & t.LocalPort & ",000000,5"
+            RWStr2INI("Server", "HostSetupPwd", "abc", True)
+            ' 连接设置 on 参数设置.
+            s.Form.Invoke(New MethodInvoker(Sub() s.Form.TabControl1.SelectedIndex = 2))
+            ' Mode 2 asks for the password of the setting: another sends nothing.
+            chooseIp(host & ",2")
+            Assert.StartsWith("Message|服务器模式不允许更改服务器参数", Dialog(s.Form, Sub() s.Form.cmdSetMcu.PerformClick()))
+            Assert.Equal("input", Dialog(s.Form, Sub() Threading.Thread.Sleep(0), "88888888"))
+            t.Udp.Client.ReceiveTimeout = 1500
+            Assert.Throws(Of SocketException)(Sub() t.Receive())
+            t.Udp.Client.ReceiveTimeout = 10000
+            Assert.StartsWith("Message|服务器模式不允许更改服务器参数", Dialog(s.Form, Sub() s.Form.cmdSetMcu.PerformClick()))
+            Assert.Equal("input", Dialog(s.Form, Sub() Threading.Thread.Sleep(0), "abc"))
+            answer(&H50)
+            answer(&H48)
+            Assert.StartsWith("Message|操作完成,OK!", Dialog(s.Form, Sub() Threading.Thread.Sleep(0)))
+            ' Without a mode the connection is mode 1, which asks for no password.
+            chooseIp(host)
+            s.Form.BeginInvoke(New MethodInvoker(Sub() s.Form.cmdSetMcu.PerformClick()))
+            answer(&H50)
+            answer(&H48)
+            Assert.StartsWith("Message|操作完成,OK!", Dialog(s.Form, Sub() Threading.Thread.Sleep(0)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PhotosAreExportedFromEmpPictureIntoPhoto()
         Dim cn As New SqlClient.SqlConnection(sqlConnStr)
