@@ -20,8 +20,8 @@ Partial Friend Class Client
         Try
             sqlConnStr = RWStr2INI("Server", "DatabaseConnection", "", False, "")
             If sqlConnStr.Length < 1 Then
-                'localhost
-                sqlConnStr = "Data Source=(Local);Initial Catalog=MCU;Persist Security Info=False;User ID=sa;Password="
+                'localhost, signed in as the Windows user: no built-in login
+                sqlConnStr = "Data Source=(Local);Initial Catalog=MCU;Persist Security Info=False;Integrated Security=SSPI;"
                 RWStr2INI("Server", "DatabaseConnection", sqlConnStr, True, "")
             End If
 
@@ -76,13 +76,16 @@ Partial Friend Class Client
         On Error Resume Next
         Dim str As String, strAry() As String
         If bWrite Then
-            str = TextBox1.Text & ":" & TextBox2.Text
+            ' The password is kept encrypted for this Windows user (DPAPI), not as text.
+            str = TextBox1.Text & ":" & Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(TextBox2.Text), Nothing, DataProtectionScope.CurrentUser))
             If oldCuserData <> str Then RWStr2INI("Server", "CUserName", str, True, "")
         Else
             oldCuserData = RWStr2INI("Server", "CUserName", ":", False, "")
             strAry = Split(oldCuserData, ":")
             TextBox1.Text = strAry(0)
             TextBox2.Text = strAry(1)
+            ' A password that does not decrypt, as one saved as text, stays as read.
+            TextBox2.Text = System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(strAry(1)), Nothing, DataProtectionScope.CurrentUser))
         End If
 
         Dim str1 As String

@@ -46,8 +46,9 @@ Partial Friend Class Client
                 'core
                 If cPos.X > 0 Then
                     ' This branch is reached only while the header cell is displayed. Off-screen
-                    ' columns give X 0, and their checkbox is hidden.
-                    cPos.Offset(sender.Left + 1, sender.Top)
+                    ' columns give X 0, and their checkbox is hidden. The checkbox is the grid's
+                    ' own child, so the cell's place in the grid is its place.
+                    cPos.Offset(1, 0)
                     objCheckBox.Location = cPos
                     ' A column 100 wide with a 30-high header gives a 94 x 24 checkbox.
                     objCheckBox.Size = New System.Drawing.Size(sender.Columns(i).Width - 6, sender.ColumnHeadersHeight - 6)
@@ -86,9 +87,9 @@ Partial Friend Class Client
                 Exit Sub
             Else
                 Dim Input As String = InputBox("请输入密码" & vbCrLf & "注意:更改服务器参后机器可能再也无法连接!", "输入")
-                ' Any other input, including Cancel (which returns ""), aborts without contacting
-                ' the device.
-                If Input <> "88888888" Then Exit Sub
+                ' The password is the setting HostSetupPwd. Any other input, including Cancel
+                ' (which returns ""), or no such setting aborts without contacting the device.
+                If Input = "" Or Input <> RWStr2INI("Server", "HostSetupPwd") Then Exit Sub
             End If
         End If
         Dim bFlag As Boolean
@@ -175,8 +176,9 @@ Partial Friend Class Client
 
 #Region "用户注册"
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
+        Dim xlApp As Excel.ApplicationClass = Nothing
         Try
-            Dim xlApp As New Excel.ApplicationClass
+            xlApp = New Excel.ApplicationClass
             Dim xlBook As Excel.Workbook = xlApp.Workbooks.Add()
             Dim xlSheet As Excel.Worksheet
             xlSheet = xlBook.Worksheets(1)
@@ -205,13 +207,16 @@ Partial Friend Class Client
             ' 11 grid rows show 10.
             MessageBox.Show(filename, "成功导出 " & (i - 1).ToString & " 条", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Catch ex As Exception
+            ' Excel is quit on a failure too, so no hidden Excel stays behind.
+            If xlApp IsNot Nothing Then xlApp.Quit()
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+        Dim xlApp As Excel.ApplicationClass = Nothing
         Try
-            Dim xlApp As New Excel.ApplicationClass
+            xlApp = New Excel.ApplicationClass
             Dim xlBook As Excel.Workbook = xlApp.Workbooks.Open(System.Windows.Forms.Application.StartupPath & "\名单.xls")
             Dim xlSheet As Excel.Worksheet = xlBook.Worksheets(1)
             Dim FR_M_EmpList(1) As String
@@ -267,6 +272,8 @@ Partial Friend Class Client
             xlApp.Workbooks.Close()
             xlApp.Quit()
         Catch ex As Exception
+            ' Excel is quit on a failure too, so no hidden Excel stays behind.
+            If xlApp IsNot Nothing Then xlApp.Quit()
             MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub

@@ -43,6 +43,17 @@ Public Class ClientTests
         c.OnForm(Sub() c.Form.TextBox2.Text = "1234")
         Assert.True(c.OnForm(Function() c.Form.OpenDbConnect()))
         Assert.Equal(Color.White, c.OnForm(Function() c.Form.TextBox1.BackColor))
+        ' Without a connection setting the local server is tried as the Windows user, and that is
+        ' what is saved: no built-in login. Nothing listens there, so it fails (in about 15 s).
+        Dim conn As String = RWStr2INI("Server", "DatabaseConnection")
+        RWStr2INI("Server", "DatabaseConnection", "", True)
+        c.Form.BeginInvoke(New Action(Sub() c.Form.OpenDbConnect()))
+        WaitFor(Function() RWStr2INI("Server", "DatabaseConnection") <> "")
+        Assert.Equal("Data Source=(Local);Initial Catalog=MCU;Persist Security Info=False;Integrated Security=SSPI;", RWStr2INI("Server", "DatabaseConnection"))
+        Threading.Thread.Sleep(10000)
+        Assert.StartsWith("ERROR|", c.Dialog(Sub() Threading.Thread.Sleep(0)))
+        RWStr2INI("Server", "DatabaseConnection", conn, True)
+        Assert.True(c.OnForm(Function() c.Form.OpenDbConnect()))
     End Sub
 
     <Fact>
@@ -75,6 +86,14 @@ Public Class ClientTests
         Assert.Equal({"5"}, c.OnForm(Function() Grid(8).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value.ToString).ToArray()))
         SelectTab(0)
         WaitFor(Function() c.OnForm(Function() Grid(0).Controls.ContainsKey("Ck_AutoUp")))
+        ' A header box shown sits on its column's header cell.
+        Dim shown As CheckBox = Nothing
+        WaitFor(Function() c.OnForm(Function()
+                                        shown = Grid(0).Controls.OfType(Of CheckBox).FirstOrDefault(Function(b) b.Visible)
+                                        Return shown IsNot Nothing
+                                    End Function))
+        Dim cell As Rectangle = c.OnForm(Function() Grid(0).GetCellDisplayRectangle(Grid(0).Columns(Mid(shown.Name, 4)).Index, -1, True))
+        Assert.Equal(New Point(cell.X + 1, cell.Y), c.OnForm(Function() shown.Location))
         For Each value As Boolean In {True, False}
             c.OnForm(Sub() CType(Grid(0).Controls("Ck_AutoUp"), CheckBox).Checked = value)
             Assert.All(c.OnForm(Function() Grid(0).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("AutoUp").Value).ToArray()), Sub(v) Assert.Equal(value, v))
@@ -146,6 +165,18 @@ Public Class ClientTests
         Finally
             c.Terminal.Silent = False
         End Try
+        ' In server mode 服务器参数写到机器 takes only the password of the setting HostSetupPwd.
+        RWStr2INI("Server", "HostSetupPwd", "abc", True)
+        c.OnForm(Sub() c.Form.AxSPKQJ.ConnectMode = 2)
+        Try
+            For Each pwd As String In {"88888888", "abc"}
+                Assert.StartsWith("Message|服务器模式不允许更改服务器参数", c.Dialog(Sub() c.Form.Button3.PerformClick()))
+                Assert.Equal("input", c.Dialog(Sub() Threading.Thread.Sleep(0), pwd))
+            Next
+            Assert.StartsWith("Message|操作完成,OK!", c.Dialog(Sub() Threading.Thread.Sleep(0)))
+        Finally
+            c.OnForm(Sub() c.Form.AxSPKQJ.ConnectMode = 0)
+        End Try
     End Sub
 
     <Fact>
@@ -191,6 +222,14 @@ Public Class ClientTests
                  End Sub)
         Assert.Equal("10.0.0.2", c.OnForm(Function() c.Form.ComboBox8.Text))
         Assert.Equal("192.168.1.9", c.OnForm(Function() c.Form.ComboBox4.Text))
+        ' The password is kept encrypted, and read back.
+        Assert.StartsWith("admin:", RWStr2INI("Server", "CUserName"))
+        Assert.NotEqual("admin:1234", RWStr2INI("Server", "CUserName"))
+        c.OnForm(Sub()
+                     c.Form.TextBox2.Text = ""
+                     userData.Invoke(c.Form, {False})
+                 End Sub)
+        Assert.Equal("1234", c.OnForm(Function() c.Form.TextBox2.Text))
         Assert.Equal("7,1,9600,192.168.1.9,000000,0.0.0.0,8788,10.0.0.2,False", RWStr2INI("Temp", "userda1"))
     End Sub
 End Class
