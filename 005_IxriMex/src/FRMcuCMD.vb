@@ -137,7 +137,7 @@ Module FRMcuCMD
         End If
 
         tBufHex = Hex(CLng(CardID)).PadLeft(8, "0")
-        tBufHex = tBufHex + Hex(DoorGroupA Mod 16) + Hex(DoorGroupB Mod 16) + Hex(DoorGroupB Mod 16).PadLeft(2, "0")
+        tBufHex = tBufHex + Hex(DoorGroupA Mod 16) + Hex(DoorGroupB Mod 16) + Hex(InfoGroup Mod 256).PadLeft(2, "0")
         tBufHex = "FEFE10" + Hex(McuID Mod 256).PadLeft(2, "0") + "0000184580" + Hex(dtid).PadLeft(2, "0") + tBufHex + tNam + "0000"
         CardEnrolToMcu = FormatSendData(tBufHex, "000000")
 

@@ -24,24 +24,27 @@ Class SetupMcu
 
         Try
             '清理时间超过..的控制器的命令ID
-            While Socket2Thread.ClientCmdIdList.Count > 0
-                ' Commands unanswered for 330 s free their terminal, so new changes can be queued
-                ' for it.
-                If Math.Abs(DateDiff("s", Socket2Thread.ClientCmdIdList(1)(2), Now)) < 330 Then Exit While
-                Try
-                    Dim aMcuId As Integer = Socket2Thread.ClientCmdIdList(1)(3)
-                    DataManage.cmdNew(aMcuId) = 0
-                    CmdLists.Remove(aMcuId.ToString)
-                Catch ex As Exception
-                End Try
+            ' UdpS2_Event changes the list on other threads: one at a time changes it.
+            SyncLock Socket2Thread.ClientCmdIdList
+                While Socket2Thread.ClientCmdIdList.Count > 0
+                    ' Commands unanswered for 330 s free their terminal, so new changes can be queued
+                    ' for it.
+                    If Math.Abs(DateDiff("s", Socket2Thread.ClientCmdIdList(1)(2), Now)) < 330 Then Exit While
+                    Try
+                        Dim aMcuId As Integer = Socket2Thread.ClientCmdIdList(1)(3)
+                        DataManage.cmdNew(aMcuId) = 0
+                        CmdLists.Remove(aMcuId.ToString)
+                    Catch ex As Exception
+                    End Try
 
-                Try
-                    Socket2Thread.ClientCmdIdList.Remove(1)
-                Catch ex As Exception
+                    Try
+                        Socket2Thread.ClientCmdIdList.Remove(1)
+                    Catch ex As Exception
 
-                End Try
+                    End Try
 
-            End While
+                End While
+            End SyncLock
         Catch ex As Exception
 
         End Try
@@ -66,26 +69,30 @@ Class SetupMcu
             da_FR_M_McList.Fill(dt_FR_M_McList)
 
             For Each dr_FR_M_McList As DataRow In dt_FR_M_McList.Rows
-                If CBool(dr_FR_M_McList("Del")) = True Then
-                    DataManage.delMcuList(dr_FR_M_McList("MID"))
-                    ' A deleted terminal with SN shorter than 5 characters loses its row and
-                    ' cached data. Otherwise only AutoUp is cleared.
-                    If dr_FR_M_McList("SN").ToString.Length < 5 Then
-                        DataManage.AllMcuDa(dr_FR_M_McList("MID")) = Nothing
-                        Dim cmd_FR_M_McList As New SqlCommand("DELETE FROM FR_M_McList WHERE [MID] = @MID", cnn)
-                        cmd_FR_M_McList.Parameters.AddWithValue("@MID", dr_FR_M_McList("MID"))
-                        cmd_FR_M_McList.ExecuteNonQuery()
+                ' A row that fails is skipped; the rows after it are still taken.
+                Try
+                    If CBool(dr_FR_M_McList("Del")) = True Then
+                        DataManage.delMcuList(dr_FR_M_McList("MID"))
+                        ' A deleted terminal with SN shorter than 5 characters loses its row and
+                        ' cached data. Otherwise only AutoUp is cleared.
+                        If dr_FR_M_McList("SN").ToString.Length < 5 Then
+                            DataManage.AllMcuDa(dr_FR_M_McList("MID")) = Nothing
+                            Dim cmd_FR_M_McList As New SqlCommand("DELETE FROM FR_M_McList WHERE [MID] = @MID", cnn)
+                            cmd_FR_M_McList.Parameters.AddWithValue("@MID", dr_FR_M_McList("MID"))
+                            cmd_FR_M_McList.ExecuteNonQuery()
+                        Else
+                            Dim cmd_FR_M_McList As New SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = @MID", cnn)
+                            cmd_FR_M_McList.Parameters.AddWithValue("@MID", dr_FR_M_McList("MID"))
+                            cmd_FR_M_McList.ExecuteNonQuery()
+                        End If
                     Else
+                        DataManage.UpdateMcuList(dr_FR_M_McList("GName").ToString, dr_FR_M_McList("MID"), "", 0, dr_FR_M_McList("nAddr"), dr_FR_M_McList("SN").ToString, dr_FR_M_McList("Place").ToString, dr_FR_M_McList("TableName").ToString)
                         Dim cmd_FR_M_McList As New SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = @MID", cnn)
                         cmd_FR_M_McList.Parameters.AddWithValue("@MID", dr_FR_M_McList("MID"))
                         cmd_FR_M_McList.ExecuteNonQuery()
                     End If
-                Else
-                    DataManage.UpdateMcuList(dr_FR_M_McList("GName").ToString, dr_FR_M_McList("MID"), "", 0, dr_FR_M_McList("nAddr"), dr_FR_M_McList("SN").ToString, dr_FR_M_McList("Place").ToString, dr_FR_M_McList("TableName").ToString)
-                    Dim cmd_FR_M_McList As New SqlCommand("UPDATE FR_M_McList SET AutoUp = 0 WHERE [MID] = @MID", cnn)
-                    cmd_FR_M_McList.Parameters.AddWithValue("@MID", dr_FR_M_McList("MID"))
-                    cmd_FR_M_McList.ExecuteNonQuery()
-                End If
+                Catch ex As Exception
+                End Try
             Next
             dt_FR_M_McList.Clear()
             dt_FR_M_McList.Dispose()
@@ -327,7 +334,9 @@ Class SetupMcu
                 Dim aClientPort As Integer = CType(Socket1Thread.UdpS1.Client.LocalEndPoint, Net.IPEndPoint).Port
                 ' Entry layout: loopback address, local UDP port, send time, MID, completion SQL,
                 ' next-step field. Its time drives the 330 s expiry in RefreshMcuList.
-                Socket2Thread.ClientCmdIdList.Add(New Object() {"127.0.0.1", aClientPort, Now, cmdId(0), cmdId(4), cmdId(3)}, MakeCmdId(cmdId(1), aIpAndPort.Ip, aIpAndPort.Port, False))
+                SyncLock Socket2Thread.ClientCmdIdList
+                    Socket2Thread.ClientCmdIdList.Add(New Object() {"127.0.0.1", aClientPort, Now, cmdId(0), cmdId(4), cmdId(3)}, MakeCmdId(cmdId(1), aIpAndPort.Ip, aIpAndPort.Port, False))
+                End SyncLock
             End If
 
         Catch ex As Exception
@@ -374,7 +383,9 @@ Class SetupMcu
         Try
             ' The entry is removed even when e(1) reports a non-zero status, which leaves the step
             ' waiting for a later heartbeat.
-            Socket2Thread.ClientCmdIdList.Remove(e(0))
+            SyncLock Socket2Thread.ClientCmdIdList
+                Socket2Thread.ClientCmdIdList.Remove(e(0))
+            End SyncLock
         Catch ex As Exception
         End Try
     End Sub

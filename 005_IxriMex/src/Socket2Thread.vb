@@ -20,31 +20,34 @@ Module Socket2Thread
         Try
             If receiveBytes(6) = &HFE And receiveBytes(7) = &HFE And receiveBytes.Length >= 15 Then
                 If receiveBytes(13) <> &H4A Then '客户端发命令
-                    tMcuId = CShort(receiveBytes(8) + 240) Mod 128 * 256 + receiveBytes(9)
+                    tMcuId = (CShort(receiveBytes(8) + 240) Mod 128) * 256 + receiveBytes(9)
                     tNewIpPort = DataManage.getMcuIpPort(tMcuId)
                     If tNewIpPort.Port = 0 Then
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)
                         Exit Sub
                     Else
                         UdpSend(receiveBytes, tNewIpPort.Ip, tNewIpPort.Port)
-                        ClientCmdIdList.Add({Ip, Port, Now}, FRMcuCMD.MakeCmdId(receiveBytes, tNewIpPort.Ip, tNewIpPort.Port, False), , )
-                        While ClientCmdIdList.Count > 0
-                            Try
-                                If Math.Abs(DateDiff("s", ClientCmdIdList(1)(2), Now)) < 90 Then
-                                    Exit While
-                                Else
-                                    ClientCmdIdList.Remove(1)
-                                End If
-                            Catch ex As Exception
-                            End Try
-                        End While
+                        ' Packets are handled on several threads at once: one at a time changes the list.
+                        SyncLock ClientCmdIdList
+                            ClientCmdIdList.Add({Ip, Port, Now}, FRMcuCMD.MakeCmdId(receiveBytes, tNewIpPort.Ip, tNewIpPort.Port, False), , )
+                            While ClientCmdIdList.Count > 0
+                                Try
+                                    If Math.Abs(DateDiff("s", ClientCmdIdList(1)(2), Now)) < 90 Then
+                                        Exit While
+                                    Else
+                                        ClientCmdIdList.Remove(1)
+                                    End If
+                                Catch ex As Exception
+                                End Try
+                            End While
+                        End SyncLock
                         Exit Sub
                     End If
                 End If
             End If
             If receiveBytes.Length = 28 Then
                 If receiveBytes(6) = &HFE And receiveBytes(7) = &HFE And receiveBytes(13) = &H4A Then '退款命令
-                    tMcuId = CShort(receiveBytes(8) + 240) Mod 128 * 256 + receiveBytes(9)
+                    tMcuId = (CShort(receiveBytes(8) + 240) Mod 128) * 256 + receiveBytes(9)
                     tNewIpPort = DataManage.getMcuIpPort(tMcuId)
                     If tNewIpPort.Port = 0 Then
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)

@@ -13,7 +13,10 @@ Module weixin
         Dim request As HttpWebRequest = WebRequest.Create(url)
         request.Method = "GET"
         Dim streamReader As New StreamReader(request.GetResponse.GetResponseStream, System.Text.Encoding.UTF8)
-        Return streamReader.ReadToEnd
+        Dim HTML As String = streamReader.ReadToEnd
+        ' Closing the reader closes the response and frees its connection.
+        streamReader.Close()
+        Return HTML
     End Function
     Private Function HttpPostData(ByVal url As String, ByVal [data] As String) As String
         Dim enc As System.Text.Encoding = System.Text.Encoding.UTF8
@@ -31,7 +34,10 @@ Module weixin
             Dim myResponse As HttpWebResponse = request.GetResponse()
             Dim ReceiveStream As Stream = myResponse.GetResponseStream()
             Dim reader As StreamReader = New StreamReader(ReceiveStream, enc)
-            Return reader.ReadToEnd
+            Dim result As String = reader.ReadToEnd
+            reader.Close()
+            myResponse.Close()
+            Return result
         Catch ex As Exception
 
         End Try
@@ -50,12 +56,14 @@ Module weixin
         Catch ex As Exception
 
         End Try
-        appid = "YOUR_APP_ID"
-        secret = "YOUR_APP_SECRET"
+        ' The application's id and secret are settings, not part of the program.
+        appid = DataManage.RWStr2INI("WeiXin", "AppId", "", False, "")
+        secret = DataManage.RWStr2INI("WeiXin", "AppSecret", "", False, "")
         url = "https://api.weixin.qq.com/cgi-bin/token?grant_type=client_credential&appid=" & appid & "&secret=" & secret
         HTML = HttpGetData(url)
         Dim jd As JObject = JsonConvert.DeserializeObject(HTML)
-        token = jd("access_token").ToString
+        ' An error reply has no access_token: no token then.
+        token = jd("access_token")?.ToString
         If token <> "" Then
             token_int = token
             lastgettoken = Now
@@ -75,6 +83,8 @@ Module weixin
         Dim url2 As String = "https://api.weixin.qq.com/cgi-bin/message/template/send?access_token=" & token
         Dim postResult As String = HttpPostData(url2, jsondata)
         Dim jresult As JObject = JsonConvert.DeserializeObject(postResult)
+        ' A failed post returns no text, so nothing was sent.
+        If jresult Is Nothing Then Return False
         If jresult("errcode").ToString = 0 Then Return True
         Return False
     End Function
@@ -98,10 +108,11 @@ Module weixin
         Catch ex As Exception
 
         End Try
-        mysqls = "mysql.example"
-        mysqluid = "kquser"
-        mysqlpwd = "YOUR_PASSWORD"
-        mysqldb = "kquser"
+        ' The database's address and login are settings, not part of the program.
+        mysqls = DataManage.RWStr2INI("MySql", "Server", "", False, "")
+        mysqluid = DataManage.RWStr2INI("MySql", "UserId", "", False, "")
+        mysqlpwd = DataManage.RWStr2INI("MySql", "Password", "", False, "")
+        mysqldb = DataManage.RWStr2INI("MySql", "Database", "", False, "")
         mysqlcn = "DRIVER={MySQL ODBC 5.1 Driver};SERVER=" & mysqls & ";DATABASE=" & mysqldb & ";UID=" & mysqluid & ";PWD=" & mysqlpwd & ";OPTION=3;stmt=SET NAMES UTF8"
         Return mysqlcn
     End Function
