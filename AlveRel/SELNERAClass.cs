@@ -232,12 +232,12 @@ namespace AlveRel
         
         Inc_NewCap = 3,
         
+        Inc_Busy = 4,
+        
         /// <summary>
         /// Inc_Version is 99 rather than the next value in sequence. Code that loops or
         /// range-checks over this enum cannot assume the values are contiguous.
         /// </summary>
-        Inc_Busy = 4,
-        
         Inc_Version = 99,
 
         McAnswer = 0x80,

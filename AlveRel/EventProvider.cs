@@ -1,11 +1,8 @@
 namespace AlveRel
 {
     using System;
-    using System.Collections;
-    using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
     using System.Runtime.InteropServices.ComTypes;
-    using System.Security.Permissions;
 
     /// <summary>
     /// The numeric values are fixed because they cross the COM boundary. Renumbering them would
@@ -95,16 +92,15 @@ namespace AlveRel
                 {
                     this.Init();
                 }
-                __SELNERA_SinkHelper rveHelper = new __SELNERA_SinkHelper();
-                int num = 0;
+                __SELNERA_SinkHelper helper = new __SELNERA_SinkHelper();
                 // Each handler gets its own sink and its own Advise cookie, so one handler can be
                 // unadvised without touching the others.
-                this.m_ConnectionPoint.Advise(rveHelper, out num);
+                this.m_ConnectionPoint.Advise(helper, out int cookie);
                 // The cookie is kept on the helper because Unadvise in remove_ needs it to detach
                 // this exact sink.
-                rveHelper.m_dwCookie = num;
-                rveHelper.m_InputEventReDelegate = handler;
-                this.m_aEventSinkHelpers.Add(rveHelper);
+                helper.m_dwCookie = cookie;
+                helper.m_InputEventReDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
         }
 
@@ -116,12 +112,11 @@ namespace AlveRel
                 {
                     this.Init();
                 }
-                __SELNERA_SinkHelper rveHelper = new __SELNERA_SinkHelper();
-                int num = 0;
-                this.m_ConnectionPoint.Advise(rveHelper, out num);
-                rveHelper.m_dwCookie = num;
-                rveHelper.m_ProgressEventDelegate = handler;
-                this.m_aEventSinkHelpers.Add(rveHelper);
+                __SELNERA_SinkHelper helper = new __SELNERA_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out int cookie);
+                helper.m_dwCookie = cookie;
+                helper.m_ProgressEventDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
         }
 
@@ -133,12 +128,11 @@ namespace AlveRel
                 {
                     this.Init();
                 }
-                __SELNERA_SinkHelper rveHelper = new __SELNERA_SinkHelper();
-                int num = 0;
-                this.m_ConnectionPoint.Advise(rveHelper, out num);
-                rveHelper.m_dwCookie = num;
-                rveHelper.m_SendACKEventDelegate = handler;
-                this.m_aEventSinkHelpers.Add(rveHelper);
+                __SELNERA_SinkHelper helper = new __SELNERA_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out int cookie);
+                helper.m_dwCookie = cookie;
+                helper.m_SendACKEventDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
         }
 
@@ -150,13 +144,10 @@ namespace AlveRel
 
         private void Init()
         {
-            IConnectionPoint poind = null;
-            byte[] b = new byte[] { 0x88, 0xea, 0xfb, 0xb9, 230, 0x73, 170, 0x40, 0xa3, 0x16, 0xa3, 0xf6, 0xa3, 0xbf, 0xbd, 0x42 };
-            Guid iid = new Guid(b);
+            Guid iid = typeof(__SELNERA).GUID;
             // This looks up the connection point for the event interface given by this IID. The
             // sink helpers implement that interface.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref iid, out poind);
-            this.m_ConnectionPoint = (IConnectionPoint) poind;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref iid, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 
