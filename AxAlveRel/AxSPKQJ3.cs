@@ -3,12 +3,9 @@ namespace AxAlveRel
     using AlveRel;
     using System;
     using System.ComponentModel;
-    using System.Reflection;
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
-    using System.Security.Permissions;
     using System.Windows.Forms;
-    using System.Windows.Forms.Design;
 
     /// <summary>
     /// Wraps the vendor ActiveX terminal control. Every member forwards to the COM interface held
@@ -645,7 +642,7 @@ namespace AxAlveRel
             }
             // Fills in a fixed port value and an empty host name. Callers that need another port
             // must use the four-argument overload.
-            object[] parameters = new object[] { mCID, sIp, (short) 0x2254, "" };
+            object[] parameters = new object[] { mCID, sIp, (short) 8788, "" };
             return (bool) typeof(_SELNERA).GetMethod("HostSetup").Invoke(this.ocx, parameters);
         }
 
