@@ -402,26 +402,26 @@ Partial Friend Class Client
                 '激活Update
                 UDaGridView.CurrentCell = Nothing
 
-                Dim SCB_C As New SqlCommandBuilder(cDataAdapter(Idx))
+                Dim commandBuilder As New SqlCommandBuilder(cDataAdapter(Idx))
                 '更新所有更改过的行
                 cDataAdapter(Idx).Update(uDataTable(Idx).GetChanges)
                 ' The rows written are now the table's own, so the next save writes only new changes.
                 uDataTable(Idx).AcceptChanges()
 
-                SCB_C.Dispose()
+                commandBuilder.Dispose()
             End If
 
-        Catch oex As Exception
-            MessageBox.Show(oex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub Client_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
 
-        Dim processRuining As System.Diagnostics.Process = RunningInstance()
-        If processRuining IsNot Nothing Then
-            HandleRunningInstance(processRuining)
+        Dim processRunning As System.Diagnostics.Process = RunningInstance()
+        If processRunning IsNot Nothing Then
+            HandleRunningInstance(processRunning)
             Me.Close()
             Exit Sub
         End If

@@ -31,7 +31,6 @@ Partial Friend Class Client
             If InStr(sender.Columns(i).CellType.Name, "CheckBox", CompareMethod.Text) > 0 Then
                 'CheckBox名称指定为: Ck_ + DataField, 建立DataGridView时CheckBox列的DataField要与ck_后的名称一致的
                 objCtlName = "Ck_" & sender.Columns(i).Name
-                'core
                 objCheckBox = sender.Controls(objCtlName)
                 ' Each header checkbox is created once and then reused on every later paint.
                 If IsNothing(objCheckBox) Then
@@ -41,9 +40,7 @@ Partial Friend Class Client
                     AddHandler objCheckBox.CheckedChanged, AddressOf ckBox_CheckedChanged
                     sender.Controls.Add(objCheckBox)
                 End If
-                'core
                 cPos = sender.GetCellDisplayRectangle(i, -1, True).Location
-                'core
                 If cPos.X > 0 Then
                     ' This branch is reached only while the header cell is displayed. Off-screen
                     ' columns give X 0, and their checkbox is hidden. The checkbox is the grid's
@@ -80,7 +77,7 @@ Partial Friend Class Client
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' For connect modes other than Server and CSServer, the user must answer Yes (the default
+        ' For connect modes other than cn_comm and cn_tcip, the user must answer Yes (the default
         ' button is No) and enter the password before anything is written.
         If (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.cn_comm) And (AxSPKQJ.ConnectMode <> AlveRel.ConnectType.cn_tcip) Then
             If MessageBox.Show("服务器模式不允许更改服务器参数" & vbCrLf & "注意:更改服务器参后机器可能再也无法连接!" & vbCrLf & "是否继续要更改???", "Message", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> Windows.Forms.DialogResult.Yes Then
@@ -219,7 +216,7 @@ Partial Friend Class Client
             xlApp = New Excel.ApplicationClass
             Dim xlBook As Excel.Workbook = xlApp.Workbooks.Open(System.Windows.Forms.Application.StartupPath & "\名单.xls")
             Dim xlSheet As Excel.Worksheet = xlBook.Worksheets(1)
-            Dim FR_M_EmpList(1) As String
+            Dim insertLists(1) As String
             Dim i As Integer
             Dim s As String
             Dim cnnCmd As SqlClient.SqlCommand
@@ -230,13 +227,13 @@ Partial Friend Class Client
                 Dim cnnParams As New List(Of SqlClient.SqlParameter)
                 ' Both lists are rebuilt for each sheet row: index 0 holds column names and index
                 ' 1 holds matching parameter names.
-                FR_M_EmpList(0) = DataGridView1.Columns(0).DataPropertyName
+                insertLists(0) = DataGridView1.Columns(0).DataPropertyName
                 s = xlSheet.Cells(i, 1).Text
                 If s Is Nothing Then Exit While
                 ' Import stops at the first row whose column A is blank or not numeric. Rows below
                 ' it are never read.
                 If Not IsNumeric(s) Then Exit While
-                FR_M_EmpList(1) = "@p0"
+                insertLists(1) = "@p0"
                 cnnParams.Add(New SqlClient.SqlParameter("@p0", CObj(CDec(s))))
                 Dim j As Integer
                 For j = 1 To 7
@@ -244,15 +241,15 @@ Partial Friend Class Client
                     ' Empty cells are left out of both the column list and the value list, so the
                     ' database decides those columns.
                     If s.Length > 0 Then
-                        FR_M_EmpList(0) += "," & DataGridView1.Columns(j).DataPropertyName
+                        insertLists(0) += "," & DataGridView1.Columns(j).DataPropertyName
                         ' Sheet columns map by position to grid columns 0-7, so the sheet layout
                         ' must match the grid order. Grid columns 1 and 2 always go in as strings.
                         ' Later numeric cells are sent as Decimal.
                         If j <= 2 Or Not IsNumeric(s) Then
-                            FR_M_EmpList(1) += ",@p" & j
+                            insertLists(1) += ",@p" & j
                             cnnParams.Add(New SqlClient.SqlParameter("@p" & j, s))
                         Else
-                            FR_M_EmpList(1) += ",@p" & j
+                            insertLists(1) += ",@p" & j
                             cnnParams.Add(New SqlClient.SqlParameter("@p" & j, CObj(CDec(s))))
                         End If
                     End If
@@ -260,7 +257,7 @@ Partial Friend Class Client
                 ' A row that fails to insert is skipped without notice and the loop moves on to
                 ' the next row.
                 Try
-                    cnnCmd = New SqlClient.SqlCommand("INSERT INTO FR_M_EmpList (" & FR_M_EmpList(0) & ") VALUES (" & FR_M_EmpList(1) & ")", cnn)
+                    cnnCmd = New SqlClient.SqlCommand("INSERT INTO FR_M_EmpList (" & insertLists(0) & ") VALUES (" & insertLists(1) & ")", cnn)
                     cnnCmd.Parameters.AddRange(cnnParams.ToArray())
                     cnnCmd.ExecuteNonQuery()
                 Catch ex As Exception
