@@ -15,7 +15,7 @@ if [ "${1:-}" = test ]; then
     run=""
     [ -z "${DISPLAY:-}" ] && run="xvfb-run -a"
     status=0
-    for t in AxAlveRel.Tests 004_IxriMex/tests FRClient.Tests; do
+    for t in AxAlveRel.Tests IxriMex.Tests FRClient.Tests; do
         timeout 900 $run dotnet test "$t" --no-build || status=1
     done
     exit $status

@@ -16,7 +16,7 @@ Public Class ClientFixture
     Public Sub New()
         Dim conn As String = Nothing
         sql = StartSqlStandIn(conn)
-        For Each q As String In Split(File.ReadAllText(Path.Combine(RepoRoot(), "004_IxriMex/src/mcu.sql")), "GO" & vbCrLf)
+        For Each q As String In Split(File.ReadAllText(Path.Combine(RepoRoot(), "IxriMex/mcu.sql")), "GO" & vbCrLf)
             If q.Trim.Length > 0 Then ExecSql(conn, q)
         Next
         ExecSql(conn, "INSERT INTO FR_M_User (UserName, Pwd) VALUES ('admin', '1234')")
