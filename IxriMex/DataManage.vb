@@ -19,7 +19,7 @@ Module DataManage
         If lpFileName = "" Then lpFileName = Application.StartupPath & "\Config.ini"
         Dim x As String = New String(Chr(0), 500)
         Try
-            If GetPrivateProfileString(lpAppName, lpKeyName, "", x, x.Length, lpFileName.Clone) > 0 Then
+            If GetPrivateProfileString(lpAppName, lpKeyName, "", x, x.Length, lpFileName) > 0 Then
                 ' The buffer holds 500 characters; text after the first NUL is dropped.
                 x = Left$(x, InStr(x, Chr(0)) - 1)
             Else
@@ -28,8 +28,7 @@ Module DataManage
             ' This writes when asked and the value differs. It also writes when the key is empty
             ' and a default is given, so reading with a default seeds the file.
             If (bWrite And x <> NewValOrDefVal) Or (x.Length = 0 And NewValOrDefVal.Length > 0) Then
-                Dim ret As Integer = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName.Clone)
-                ret.ToString()
+                WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName)
                 Return NewValOrDefVal
             End If
             Return x
@@ -113,8 +112,8 @@ Module DataManage
         ' cn2 stays open after the insert; it is closed when the data thread ends.
         If Not OpenMsSqlConn(cn2) Then Exit Sub
         Try
-            Dim gff As String = "INSERT INTO FR_M_Locat(MID,DT,Location) VALUES (@MID,GETDATE(),@Location)"
-            Dim cmd As New SqlClient.SqlCommand(gff, cn2)
+            Dim SqlStr As String = "INSERT INTO FR_M_Locat(MID,DT,Location) VALUES (@MID,GETDATE(),@Location)"
+            Dim cmd As New SqlClient.SqlCommand(SqlStr, cn2)
             cmd.Parameters.AddWithValue("@MID", e(0).ToString)
             ' e(0) is the MID and e(1) is the location. Appending "" turns a Nothing location into
             ' an empty string.
@@ -154,7 +153,7 @@ Module DataManage
             If NoteTable.Length > 1 Then
                 name = NoteTable
             Else
-                name = AllMcuDa(McuId).SubItems(8).Text
+                name = AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuTableNa).Text
             End If
             ' Appending "&" guarantees ty(1) exists. "Note" gives "Note", and "Note&yyyyMM" gives
             ' "Note" plus the year and month of x.
@@ -186,11 +185,11 @@ Module DataManage
         If AllIdx(0) > 0 Then di(AllIdx(0)) = " '" & McuID.ToString & "' "
         If AllIdx(1) > 0 Then di(AllIdx(1)) = " '" & Card.ToString & "' "
         If AllIdx(2) > 0 Then di(AllIdx(2)) = " '" & t.ToString("yyyy-MM-dd HH:mm:ss") & "' "
-        Dim c00 As String = ""
+        Dim exSql As String = ""
         For i As Byte = 0 To di.Length - 1
-            c00 &= di(i)
+            exSql &= di(i)
         Next
-        Return c00
+        Return exSql
     End Function
     Private Sub SetExTable(ByRef DaIdx() As Byte, ByRef ListIdx() As String)
         Dim ty As String = RWStr2INI("Extensions", "LineTable2")
@@ -357,15 +356,15 @@ Module DataManage
         Public Port As Integer
     End Structure
     Function getMcuIpPort(McuId As UInt16) As IpAndPort
-        Dim ty As New IpAndPort
+        Dim ipPort As New IpAndPort
         Try
-            ty.Ip = AllMcuDa(McuId).SubItems(2).Text
-            ty.Port = AllMcuDa(McuId).SubItems(3).Text
+            ipPort.Ip = AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuIp).Text
+            ipPort.Port = AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuPort).Text
         Catch ex As Exception
-            ty.Ip = ""
-            ty.Port = 0
+            ipPort.Ip = ""
+            ipPort.Port = 0
         End Try
-        Return ty
+        Return ipPort
     End Function
     Public Structure usAddrPacket
         Public Ip As String
@@ -381,11 +380,11 @@ Module DataManage
                 If Not IsNothing(AllMcuDa(McuId)) Then
                     ' A serial of one character or less skips the serial check.
                     If McuSN.Length > 1 Then
-                        If AllMcuDa(McuId).SubItems(6).Text = McuSN Then
-                            AllMcuDa(McuId).SubItems(4).Text = value
+                        If AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuSN).Text = McuSN Then
+                            AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuAddr).Text = value
                         End If
                     Else
-                        AllMcuDa(McuId).SubItems(4).Text = value
+                        AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuAddr).Text = value
                     End If
                 End If
             Catch ex As Exception
@@ -401,12 +400,12 @@ Module DataManage
                     If McuSN.Length > 1 Then
                         ' The serial matches either McuSN or the ID padded to six digits, e.g. 42
                         ' gives "000042".
-                        If AllMcuDa(McuId).SubItems(6).Text = McuSN Or
-                            AllMcuDa(McuId).SubItems(6).Text = McuId.ToString.PadLeft(6, "0") Then
-                            Return AllMcuDa(McuId).SubItems(4).Text
+                        If AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuSN).Text = McuSN Or
+                            AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuSN).Text = McuId.ToString.PadLeft(6, "0") Then
+                            Return AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuAddr).Text
                         End If
                     Else
-                        Return AllMcuDa(McuId).SubItems(4).Text
+                        Return AllMcuDa(McuId).SubItems(AllMcuDaType.LVMcuAddr).Text
                     End If
                 End If
             Catch ex As Exception

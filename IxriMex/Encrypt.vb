@@ -1,6 +1,6 @@
 Module Encrypt
     Private Const EncryptVal As String = "YOUR_ENCRYPTION_KEY"
-    Public Function c(ByVal strPW As String) As String
+    Public Function Encrypt(ByVal strPW As String) As String
         Dim intRan As Byte = Now.Second
         Try
             Dim arrEncrypt() As Byte = System.Text.Encoding.ASCII.GetBytes(EncryptVal)

@@ -39,7 +39,7 @@ Module FRMcuCMD
 
     Public Function InputReply(ByRef srcbuf() As Byte, ByRef dabuf() As Byte, ByVal ErrNo As Byte) As Byte()
         Dim DataLen As Integer
-        Dim i, crc As Integer
+        Dim crc As Integer
         ' Reply size is srcbuf(11) bytes, with a minimum of 8.
         Dim myCmd(IIf(srcbuf(11) - 1 < 7, 7, srcbuf(11) - 1)) As Byte
 
@@ -76,7 +76,7 @@ Module FRMcuCMD
     Public Function FormatSendData(ByVal HexData As String, Optional ByVal ConnPwd As String = "000000") As Byte()
         Dim desData() As Byte
         Dim Lst As Integer
-        Dim i, crc As Integer
+        Dim i As Integer
         Dim pwdLen As Short
 
         If ConnPwd.Length > 0 Then

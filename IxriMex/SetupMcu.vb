@@ -419,7 +419,7 @@ Partial Class SetupMcu
                 ' rejection text.
                 If (ReplyVal And 4) = 0 Then
                 Else
-                    Dim tn As String = "FR_M_Emp_" & AllMcuDa(_mid).SubItems(9).Text
+                    Dim tn As String = "FR_M_Emp_" & AllMcuDa(_mid).SubItems(AllMcuDaType.LVMcuGID).Text
                     ' Bytes 4 to 7 are read big-endian and padded to 10 digits, e.g. 00 01 E2 40
                     ' gives "0000123456".
                     Card = CLng("&H" & Hex(bg(4)).PadLeft(2, "0") & Hex(bg(5)).PadLeft(2, "0") & Hex(bg(6)).PadLeft(2, "0") & Hex(bg(7)).PadLeft(2, "0")).ToString.PadLeft(10, "0")

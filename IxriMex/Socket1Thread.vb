@@ -11,17 +11,17 @@ Partial Module Socket1Thread
             WriteLog("发送数据到机器", ex.Message & vbCrLf & ex.StackTrace)
         End Try
     End Sub
-    Dim s As Threading.Thread       '定义接收线程
+    Dim receiveThread As Threading.Thread       '定义接收线程
     Public Sub Udp_ReceiveTh1(ByVal Port As Integer)
         On Error Resume Next
         If UdpS1 IsNot Nothing Then
             UdpS1.Close()
             Application.DoEvents()
         End If
-        If s IsNot Nothing Then s.Abort()
+        If receiveThread IsNot Nothing Then receiveThread.Abort()
 
-        s = New Threading.Thread(AddressOf UdpReceive)
-        s.Start(New Object() {Port})
+        receiveThread = New Threading.Thread(AddressOf UdpReceive)
+        receiveThread.Start(New Object() {Port})
     End Sub
     Public Delegate Sub udp_Receive(ByVal receiveBytes() As Byte, ByVal Ip As String, ByVal Port As Integer)
     Public Sub UdpReceive(netda)

@@ -38,19 +38,19 @@ Module Socket2Thread
 
                     Dim mcuId As UShort = ((receiveBytes(8) + &HF0) Mod &H80) * 256 + receiveBytes(9)
 
-                    Dim mi As IpAndPort = getMcuIpPort(mcuId)
-                    If mi.Port = 0 Then
+                    Dim mcu As IpAndPort = getMcuIpPort(mcuId)
+                    If mcu.Port = 0 Then
 
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)
                         Exit Sub
                     Else
-                        Dim mea As New usAddrPacket
-                        mea.Ip = Ip
-                        mea.Port = Port
-                        mea.t = Now
-                        mea.Mid = 0
-                        UpClientCmdId(FRMcuCMD.MakeCmdId(receiveBytes, mi.Ip, mi.Port, False), mea)
-                        UdpSend(receiveBytes, mi.Ip, mi.Port)
+                        Dim client As New usAddrPacket
+                        client.Ip = Ip
+                        client.Port = Port
+                        client.t = Now
+                        client.Mid = 0
+                        UpClientCmdId(FRMcuCMD.MakeCmdId(receiveBytes, mcu.Ip, mcu.Port, False), client)
+                        UdpSend(receiveBytes, mcu.Ip, mcu.Port)
                     End If
                     Exit Sub
                 End If
@@ -60,31 +60,31 @@ Module Socket2Thread
 
                     Dim mcuId As UShort = ((receiveBytes(8) + &HF0) Mod &H80) * 256 + receiveBytes(9)
 
-                    Dim mi As IpAndPort = getMcuIpPort(mcuId)
-                    If mi.Port = 0 Then
+                    Dim mcu As IpAndPort = getMcuIpPort(mcuId)
+                    If mcu.Port = 0 Then
 
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)
                         Exit Sub
                     End If
 
-                    Dim nip = Split(mi.Ip, ".")
-                    Dim retbs As Byte() = {receiveBytes(18), receiveBytes(19), CByte(nip(0)), CByte(nip(1)), CByte(nip(2)), CByte(nip(3)), Int(mi.Port / 256), mi.Port Mod 256}
-                    Udp2Send(FRMcuCMD.InputReply(receiveBytes, retbs, 0), Ip, Port)
+                    Dim ipParts = Split(mcu.Ip, ".")
+                    Dim replyData As Byte() = {receiveBytes(18), receiveBytes(19), CByte(ipParts(0)), CByte(ipParts(1)), CByte(ipParts(2)), CByte(ipParts(3)), Int(mcu.Port / 256), mcu.Port Mod 256}
+                    Udp2Send(FRMcuCMD.InputReply(receiveBytes, replyData, 0), Ip, Port)
 
-                    nip = Split(Ip, ".")
+                    ipParts = Split(Ip, ".")
 
                     receiveBytes(11) = 8   '长度改为 8 
-                    receiveBytes(20) = CByte(nip(0))
-                    receiveBytes(21) = CByte(nip(1))
-                    receiveBytes(22) = CByte(nip(2))
-                    receiveBytes(23) = CByte(nip(3))
+                    receiveBytes(20) = CByte(ipParts(0))
+                    receiveBytes(21) = CByte(ipParts(1))
+                    receiveBytes(22) = CByte(ipParts(2))
+                    receiveBytes(23) = CByte(ipParts(3))
                     receiveBytes(24) = Int(Port / 256)
                     receiveBytes(25) = (Port Mod 256)
 
-                    Dim chk = FRMcuCMD.CRC16(receiveBytes, &H8, receiveBytes.Length - 3)
-                    receiveBytes(receiveBytes.Length - 2) = chk Mod 256
-                    receiveBytes(receiveBytes.Length - 1) = Int(chk / 256)
-                    UdpSend(receiveBytes, mi.Ip, mi.Port)
+                    Dim crc = FRMcuCMD.CRC16(receiveBytes, &H8, receiveBytes.Length - 3)
+                    receiveBytes(receiveBytes.Length - 2) = crc Mod 256
+                    receiveBytes(receiveBytes.Length - 1) = Int(crc / 256)
+                    UdpSend(receiveBytes, mcu.Ip, mcu.Port)
                     Exit Sub
                 End If
             End If
@@ -94,16 +94,16 @@ Module Socket2Thread
         End Try
 
     End Sub
-    Dim u As Threading.Thread       '定义接收线程
+    Dim receiveThread As Threading.Thread       '定义接收线程
     Public Sub Udp_ReceiveTh2(ByVal Port As Integer)
         On Error Resume Next
         If UdpS2 IsNot Nothing Then
             UdpS2.Close()
             Application.DoEvents()
         End If
-        If u IsNot Nothing Then u.Abort()
-        u = New Threading.Thread(AddressOf Udp2Receive)
-        u.Start(New Object() {Port})
+        If receiveThread IsNot Nothing Then receiveThread.Abort()
+        receiveThread = New Threading.Thread(AddressOf Udp2Receive)
+        receiveThread.Start(New Object() {Port})
     End Sub
     Public Delegate Sub udp_Receive(ByVal receiveBytes() As Byte, ByVal Ip As String, ByVal Port As Integer)
     Public Sub Udp2Receive(netda)

@@ -85,14 +85,14 @@ L0:
         MessageShow("启动失败!!!")
     End Function
     ''' <summary>
-    ''' The list key is "K_" plus the machine ID. A negative port (SubItems(3)) or an unreadable
+    ''' The list key is "K_" plus the machine ID. A negative port (LVMcuPort) or an unreadable
     ''' item removes the machine from the list instead.
     ''' </summary>
     Public Sub UpMcuList(ByVal LVitm As ListViewItem)
         Dim McuKey As String = "K_0"
         Try
-            McuKey = "K_" & LVitm.SubItems(1).Text
-            If CInt(LVitm.SubItems(3).Text) >= 0 Then
+            McuKey = "K_" & LVitm.SubItems(AllMcuDaType.LVMcuId).Text
+            If CInt(LVitm.SubItems(AllMcuDaType.LVMcuPort).Text) >= 0 Then
                 Dim fItm As ListViewItem = Nothing
                 Try
                     fItm = Me.ListView1.Items.Item(McuKey)
@@ -598,11 +598,11 @@ L2:     ' 正常完成
         '============== 机器自检 =========================================
         Try
             Dim dLv As ListViewItem = Me.ListView1.SelectedItems(0)
-            Dim nPort As Integer = dLv.SubItems(3).Text
+            Dim nPort As Integer = dLv.SubItems(AllMcuDaType.LVMcuPort).Text
             ' Port 0 means the machine has not been seen online, so no test packet can be
             ' addressed.
             If nPort <= 0 Then Exit Sub
-            Socket1Thread.UdpSend(FRMcuCMD.TestMcu(dLv.SubItems(1).Text), dLv.SubItems(2).Text, nPort)
+            Socket1Thread.UdpSend(FRMcuCMD.TestMcu(dLv.SubItems(AllMcuDaType.LVMcuId).Text), dLv.SubItems(AllMcuDaType.LVMcuIp).Text, nPort)
         Catch ex As Exception
         End Try
     End Sub
@@ -717,7 +717,7 @@ L0:
             CheckBox5.Checked = CkVal(4)
         End If
     End Sub
-    Private Sub getRegVal()
+    Private Sub setRegVal()
         ' Only bit value 4 of ReplyVal is switched: 251 = 255 - 4 clears that bit and keeps the
         ' rest.
         If CheckBox4.Checked Or CheckBox5.Checked Then FRMcuCMD.ReplyVal = FRMcuCMD.ReplyVal Or 4 Else FRMcuCMD.ReplyVal = FRMcuCMD.ReplyVal And 251 ' 返回名单信息
@@ -728,14 +728,14 @@ L0:
         ' The two list options exclude each other. Unchecking the other box raises its handler
         ' once more, and that call finds only one box checked.
         If CheckBox4.Checked And CheckBox5.Checked Then CheckBox5.Checked = False
-        getRegVal()
+        setRegVal()
         CheckBoxConSetup(True)
     End Sub
 
     Private Sub CheckBox5_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox5.CheckStateChanged
 
         If CheckBox4.Checked And CheckBox5.Checked Then CheckBox4.Checked = False
-        getRegVal()
+        setRegVal()
         CheckBoxConSetup(True)
     End Sub
 
