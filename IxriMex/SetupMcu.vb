@@ -414,8 +414,8 @@ Partial Class SetupMcu
             ' The terminal id is little-endian in bytes 2 and 3, e.g. 05 01 gives 261.
             Dim _mid As UInt16 = bg(3) * 256 + bg(2)
             If Not IsNothing(AllMcuDa(_mid)) Then
-                Dim cmd As String = vbNullString
-                ' When bit value 4 of ReplyVal is clear, cmd stays Nothing and every card gets the
+                Dim enrolName As String = vbNullString
+                ' When bit value 4 of ReplyVal is clear, enrolName stays Nothing and every card gets the
                 ' rejection text.
                 If (ReplyVal And 4) = 0 Then
                 Else
@@ -428,20 +428,20 @@ Partial Class SetupMcu
                     Dim da As New SqlClient.SqlDataAdapter("SELECT Da FROM " & tn & " WHERE (UpType & 1)>0 AND (MID = 0 OR MID = " & _mid.ToString & ") AND Card=" & Card & " ORDER BY MID DESC", cn1)
                     Dim dt As New DataTable
                     Try
-                        If da.Fill(dt) > 0 Then cmd = dt.Rows(0)(0)
+                        If da.Fill(dt) > 0 Then enrolName = dt.Rows(0)(0)
                     Catch ex As Exception
                         ' A failed read is retried once on a reopened connection.
                         CloseSqlConn(cn1, True)
                         OpenMsSqlConn(cn1)
-                        If da.Fill(dt) > 0 Then cmd = dt.Rows(0)(0)
+                        If da.Fill(dt) > 0 Then enrolName = dt.Rows(0)(0)
                     End Try
                     dt.Clear()
                     dt.Dispose()
                     da.Dispose()
                 End If
-                If Not IsNothing(cmd) Then
+                If Not IsNothing(enrolName) Then
                     SetupData.AxKQJ2.SendDaId = -3
-                    SetupData.AxKQJ2.EnrolCard(_mid, Card, cmd, 0, RegModeVal * &H10)
+                    SetupData.AxKQJ2.EnrolCard(_mid, Card, enrolName, 0, RegModeVal * &H10)
                     UdpSend(SetupData.AxKQJ2.InceptAnnal(AlveRel.InceptType.McAnswer).Clone, Ip, Port)
                 Else
                     UdpSend(SendTextToMcu(_mid, "-非法卡-", 2), Ip, Port)
