@@ -62,7 +62,7 @@ Module DataManage
         End If
 
         If bWrite Then
-            nResult = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName.Clone)
+            nResult = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName)
             NewValOrDefVal_String = nResult.ToString
         Else
             ' At most 255 characters fit before the terminator, so longer values come back cut
@@ -71,7 +71,7 @@ Module DataManage
             Try
                 Size = ReadString.Length
                 ReadByteCount = GetPrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, _
-                ReadString, Size, lpFileName.Clone)
+                ReadString, Size, lpFileName)
                 NewValOrDefVal_String = Left(ReadString, InStr(ReadString, Chr(0)) - 1)
             Catch ex As Exception
                 NewValOrDefVal_String = ""

@@ -20,14 +20,14 @@ Partial Module Socket1Thread
         Dim s As System.Net.Sockets.Socket = UdpS1.Client
         s.IOControl(-1744830452, New Byte() {0}, New Byte() {})
         Thread.CurrentThread.IsBackground = True
-        Dim da As Integer = netda(0)
+        Dim nPort As Integer = netda(0)
         Try
-            Dim ep As New System.Net.IPEndPoint(IPAddress.Any, da)
-            Dim dr As Byte(), etask As udp_Receive
+            Dim ep As New System.Net.IPEndPoint(IPAddress.Any, nPort)
+            Dim receiveBytes As Byte(), udp As udp_Receive
             While (True)
-                dr = UdpS1.Receive(ep)
-                etask = New udp_Receive(AddressOf UdpS1_Event)
-                etask.BeginInvoke(dr, ep.Address.ToString, ep.Port, Nothing, Nothing)
+                receiveBytes = UdpS1.Receive(ep)
+                udp = New udp_Receive(AddressOf UdpS1_Event)
+                udp.BeginInvoke(receiveBytes, ep.Address.ToString, ep.Port, Nothing, Nothing)
             End While
             UdpS1.Close()
         Catch ex As Exception

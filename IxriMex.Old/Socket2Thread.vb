@@ -52,18 +52,18 @@ Module Socket2Thread
                     If tNewIpPort.Port = 0 Then
                         Udp2Send(FRMcuCMD.InputReply(receiveBytes, New Byte() {}, 8), Ip, Port)
                     Else
-                        Dim cips() As String = Split(tNewIpPort.Ip, ".")
-                        Dim [cbyte](7) As Byte
-                        [cbyte](0) = receiveBytes(18) : [cbyte](1) = receiveBytes(19)
-                        [cbyte](2) = CByte(cips(0)) : [cbyte](3) = CByte(cips(1))
-                        [cbyte](4) = CByte(cips(2)) : [cbyte](5) = CByte(cips(3))
-                        [cbyte](6) = Int(tNewIpPort.Port / 256) : [cbyte](7) = tNewIpPort.Port Mod 256
-                        Udp2Send(FRMcuCMD.InputReply(receiveBytes, [cbyte], 0), Ip, Port)
+                        Dim ipParts() As String = Split(tNewIpPort.Ip, ".")
+                        Dim replyData(7) As Byte
+                        replyData(0) = receiveBytes(18) : replyData(1) = receiveBytes(19)
+                        replyData(2) = CByte(ipParts(0)) : replyData(3) = CByte(ipParts(1))
+                        replyData(4) = CByte(ipParts(2)) : replyData(5) = CByte(ipParts(3))
+                        replyData(6) = Int(tNewIpPort.Port / 256) : replyData(7) = tNewIpPort.Port Mod 256
+                        Udp2Send(FRMcuCMD.InputReply(receiveBytes, replyData, 0), Ip, Port)
 
-                        cips = Split(Ip, ".")
+                        ipParts = Split(Ip, ".")
                         receiveBytes(11) = &H8
-                        receiveBytes(20) = CByte(cips(0)) : receiveBytes(21) = CByte(cips(1))
-                        receiveBytes(22) = CByte(cips(2)) : receiveBytes(23) = CByte(cips(3))
+                        receiveBytes(20) = CByte(ipParts(0)) : receiveBytes(21) = CByte(ipParts(1))
+                        receiveBytes(22) = CByte(ipParts(2)) : receiveBytes(23) = CByte(ipParts(3))
                         receiveBytes(24) = Int(Port / 256) : receiveBytes(25) = Port Mod 256
                         Dim crc As Integer = FRMcuCMD.CRC16(receiveBytes, 8, receiveBytes.Length - 3)
                         receiveBytes(receiveBytes.Length - 2) = crc Mod 256
@@ -83,14 +83,14 @@ Module Socket2Thread
         Dim s As System.Net.Sockets.Socket = UdpS2.Client
         s.IOControl(-1744830452, New Byte() {0}, New Byte() {})
         Thread.CurrentThread.IsBackground = True
-        Dim da As Integer = netda(0)
+        Dim nPort As Integer = netda(0)
         Try
-            Dim ep As New System.Net.IPEndPoint(IPAddress.Any, da)
-            Dim dr As Byte(), etask As udp_Receive
+            Dim ep As New System.Net.IPEndPoint(IPAddress.Any, nPort)
+            Dim receiveBytes As Byte(), udp As udp_Receive
             While (True)
-                dr = UdpS2.Receive(ep)
-                etask = New udp_Receive(AddressOf UdpS2_Event)
-                etask.BeginInvoke(dr, ep.Address.ToString, ep.Port, Nothing, Nothing)
+                receiveBytes = UdpS2.Receive(ep)
+                udp = New udp_Receive(AddressOf UdpS2_Event)
+                udp.BeginInvoke(receiveBytes, ep.Address.ToString, ep.Port, Nothing, Nothing)
             End While
             UdpS2.Close()
         Catch ex As Exception

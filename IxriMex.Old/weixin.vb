@@ -18,9 +18,9 @@ Module weixin
         streamReader.Close()
         Return HTML
     End Function
-    Private Function HttpPostData(ByVal url As String, ByVal [data] As String) As String
+    Private Function HttpPostData(ByVal url As String, ByVal data As String) As String
         Dim enc As System.Text.Encoding = System.Text.Encoding.UTF8
-        Dim postData As Byte() = enc.GetBytes([data])
+        Dim postData As Byte() = enc.GetBytes(data)
         Try
             Dim request As HttpWebRequest = WebRequest.Create(url)
             request.CookieContainer = New CookieContainer()
