@@ -38,31 +38,31 @@ namespace AlveRel
         }
 
         /// <summary>
-        /// b and c are passed by reference, so values set by the handler are returned to the COM
-        /// caller.
+        /// Respond and sTxt are passed by reference, so values set by the handler are returned to
+        /// the COM caller.
         /// </summary>
-        public void InputEventRe(string a, ref short b, ref string c)
+        public void InputEventRe(string StrNote, ref short Respond, ref string sTxt)
         {
             // A helper created for another event has this delegate null, and the call is ignored.
             if (this.m_InputEventReDelegate != null)
             {
-                this.m_InputEventReDelegate(a, ref b, ref c);
+                this.m_InputEventReDelegate(StrNote, ref Respond, ref sTxt);
             }
         }
 
-        public void ProgressEvent(string a, int b, int c)
+        public void ProgressEvent(string StrNote, int nCount, int AllCount)
         {
             if (this.m_ProgressEventDelegate != null)
             {
-                this.m_ProgressEventDelegate(a, b, c);
+                this.m_ProgressEventDelegate(StrNote, nCount, AllCount);
             }
         }
 
-        public void SendACKEvent(int a, int b)
+        public void SendACKEvent(int Send_Id, int ErrId)
         {
             if (this.m_SendACKEventDelegate != null)
             {
-                this.m_SendACKEventDelegate(a, b);
+                this.m_SendACKEventDelegate(Send_Id, ErrId);
             }
         }
     }
