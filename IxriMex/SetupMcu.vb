@@ -415,8 +415,8 @@ Partial Class SetupMcu
             Dim _mid As UInt16 = bg(3) * 256 + bg(2)
             If Not IsNothing(AllMcuDa(_mid)) Then
                 Dim enrolName As String = vbNullString
-                ' When bit value 4 of ReplyVal is clear, enrolName stays Nothing and every card gets the
-                ' rejection text.
+                ' When bit value 4 of ReplyVal is clear, enrolName stays Nothing and every card gets
+                ' the rejection text.
                 If (ReplyVal And 4) = 0 Then
                 Else
                     Dim tn As String = "FR_M_Emp_" & AllMcuDa(_mid).SubItems(AllMcuDaType.LVMcuGID).Text
