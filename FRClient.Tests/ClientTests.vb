@@ -232,4 +232,12 @@ Public Class ClientTests
         Assert.Equal("1234", c.OnForm(Function() c.Form.TextBox2.Text))
         Assert.Equal("7,1,9600,192.168.1.9,000000,0.0.0.0,8788,10.0.0.2,False", RWStr2INI("Temp", "userda1"))
     End Sub
+
+    <Fact>
+    Public Sub SettingsAreWrittenToConfigIniInAFolderNamedInChinese()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "客户端" & Guid.NewGuid().ToString("N"))).FullName
+        Assert.Equal("admin:x", RWStr2INI("Server", "CUserName", "admin:x", True, Path.Combine(dir, "Config.ini")))
+        Assert.Equal("admin:x", RWStr2INI("Server", "CUserName", "", False, Path.Combine(dir, "Config.ini")))
+        Assert.Equal({"Config.ini"}, Directory.GetFiles(dir).Select(Function(f) Path.GetFileName(f)).ToArray())
+    End Sub
 End Class

@@ -19,13 +19,15 @@ Module ClientManage
         If lpFileName = "" Then lpFileName = Application.StartupPath & "\Config.ini"
         Dim x As String = New String(Chr(0), 500)
         Try
-            If GetPrivateProfileString(lpAppName, lpKeyName, "", x, x.Length, lpFileName) > 0 Then
+            ' A copy of the file name is passed: Visual Basic hands a Declare's ByVal String back into
+            ' the variable passed, cut short where the path is not ASCII.
+            If GetPrivateProfileString(lpAppName, lpKeyName, "", x, x.Length, lpFileName.Clone) > 0 Then
                 x = Left$(x, InStr(x, Chr(0)) - 1)
             Else
                 x = ""
             End If
             If (bWrite And x <> NewValOrDefVal) Or (x.Length = 0 And NewValOrDefVal.Length > 0) Then
-                WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName)
+                WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName.Clone)
                 Return NewValOrDefVal
             End If
             Return x

@@ -61,8 +61,10 @@ Module DataManage
             lpFileName = Application.StartupPath + "\Config.ini"
         End If
 
+        ' A copy of the file name is passed: Visual Basic hands a Declare's ByVal String back into
+        ' the variable passed, cut short where the path is not ASCII.
         If bWrite Then
-            nResult = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName)
+            nResult = WritePrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, lpFileName.Clone)
             NewValOrDefVal_String = nResult.ToString
         Else
             ' At most 255 characters fit before the terminator, so longer values come back cut
@@ -71,7 +73,7 @@ Module DataManage
             Try
                 Size = ReadString.Length
                 ReadByteCount = GetPrivateProfileString(lpAppName, lpKeyName, NewValOrDefVal, _
-                ReadString, Size, lpFileName)
+                ReadString, Size, lpFileName.Clone)
                 NewValOrDefVal_String = Left(ReadString, InStr(ReadString, Chr(0)) - 1)
             Catch ex As Exception
                 NewValOrDefVal_String = ""

@@ -37,5 +37,10 @@ Public Class FrameTests
         Assert.Equal("9000", RWStr2INI("server", "serverport", "", False, ini))
         Assert.Equal("x", RWStr2INI("Other", "Key", "", False, ini))
         Assert.Equal("", RWStr2INI("Server", "None", "", False, ini))
+        ' In a folder named in Chinese the write reaches Config.ini there, not a file cut short.
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "服务器" & Guid.NewGuid().ToString("N"))).FullName
+        Assert.Equal("9000", RWStr2INI("Server", "ServerPort", "9000", True, Path.Combine(dir, "Config.ini")))
+        Assert.Equal("9000", RWStr2INI("Server", "ServerPort", "", False, Path.Combine(dir, "Config.ini")))
+        Assert.Equal({"Config.ini"}, Directory.GetFiles(dir).Select(Function(f) Path.GetFileName(f)).ToArray())
     End Sub
 End Class
