@@ -401,6 +401,8 @@ Partial Friend Class Client
             If OperationType = 2 Then
                 '激活Update
                 UDaGridView.CurrentCell = Nothing
+                ' The current row's edit is ended too, so values set in code (the header box) are saved.
+                Me.BindingContext(uDataTable(Idx)).EndCurrentEdit()
 
                 Dim commandBuilder As New SqlCommandBuilder(cDataAdapter(Idx))
                 '更新所有更改过的行
