@@ -97,9 +97,10 @@ Public Class ClientTests
         For Each value As Boolean In {True, False}
             c.OnForm(Sub() CType(Grid(0).Controls("Ck_AutoUp"), CheckBox).Checked = value)
             Assert.All(c.OnForm(Function() Grid(0).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("AutoUp").Value).ToArray()), Sub(v) Assert.Equal(value, v))
-            ' 保存 stores what the box set, the current row's value too; an error box would wait here.
+            ' 保存 stores what the box set, the current row's value too. The click is posted, so an
+            ' error box does not hold the test; the call after it returns once the click is done.
             c.Form.BeginInvoke(New Action(Sub() c.Form.ToolStripButton3.PerformClick()))
-            c.OnForm(Sub() Application.DoEvents())
+            c.OnForm(Sub() Threading.Thread.Sleep(0))
             Assert.Equal(value, CBool(c.Exec("SELECT AutoUp FROM FR_M_EmpList WHERE Card = '111'")))
         Next
         c.OnForm(Sub() c.Form.ToolStripButton2.PerformClick())
